@@ -50,7 +50,7 @@ Partial Class ChildPage
         _comparerModeArray(0) = ListViewItemComparer.ComparerMode.String
         _comparerModeArray(1) = ListViewItemComparer.ComparerMode.String
         _comparerModeArray(2) = ListViewItemComparer.ComparerMode.DateTime
-        lvRootItemSorter.ComparerModeArray = _comparerModeArray
+        lvRootItemSorter.ComparerModes = _comparerModeArray
         Me.lvRoot.ListViewItemSorter = lvRootItemSorter
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lvRoot})
 

@@ -1,5 +1,5 @@
 Imports System.Windows.Forms
-Imports FirebirdSql.Data.Firebird
+Imports FirebirdSql.Data.FirebirdClient
 Imports System.Data.SqlClient
 Partial Public Class ChildPage
     Inherits TabPage
@@ -53,7 +53,7 @@ ByVal e As EventArgs) Handles lvRoot.Resize
         If DirectCast(sender, ListView).SelectedItems.Count = 0 Then Exit Sub
         ' Each item's Tag is a key into curNodeKeys, so every listed entry needs a matching key
         ' there.
-        _frmMain.tvClassView.SelectedNode = _curNodeKeys.Item(CStr(DirectCast(sender, ListView).SelectedItems(0).Tag))
+        _frmMain.tvCodeItems.SelectedNode = _curNodeKeys.Item(CStr(DirectCast(sender, ListView).SelectedItems(0).Tag))
     End Sub
 
     Private Sub lvKeyUP(ByVal sender As Object, _
@@ -71,15 +71,15 @@ ByVal e As EventArgs) Handles lvRoot.Resize
 #End Region
 
     ''' <summary>
-    ''' MDBPath must be set before this is called, since it forms part of the connection string.
+    ''' dbPath must be set before this is called, since it forms part of the connection string.
     ''' </summary>
     Public Sub PortConnection()
-        _FbConn = New FirebirdSql.Data.Firebird.FbConnection(gVariables.strProvider & MDBPath & gVariables.htPassword.Item(gVariables.strMDB).ToString)
+        _FbConn = New FirebirdSql.Data.FirebirdClient.FbConnection(gVariables.strProvider & dbPath & gVariables.htPassword.Item(gVariables.strMDB).ToString)
         _FbConn.Open()
     End Sub
-    Dim _FbConn As FirebirdSql.Data.Firebird.FbConnection
+    Dim _FbConn As FirebirdSql.Data.FirebirdClient.FbConnection
     Public lvRootItemSorter As ListViewItemComparer
-    ReadOnly Property FbConn() As FirebirdSql.Data.Firebird.FbConnection
+    ReadOnly Property FbConn() As FirebirdSql.Data.FirebirdClient.FbConnection
         Get
             Return Me._FbConn
         End Get
@@ -95,7 +95,7 @@ ByVal e As EventArgs) Handles lvRoot.Resize
             FbConnection.ClearPool(_FbConn)
         End If
     End Sub
-    Property curNodeKeys() As Collection
+    Property collNodes() As Collection
         Get
             Return Me._curNodeKeys
         End Get
@@ -104,7 +104,7 @@ ByVal e As EventArgs) Handles lvRoot.Resize
         End Set
 
     End Property
-    Property MDBPath() As String
+    Property dbPath() As String
         Get
             Return Me._mdbPath
         End Get
@@ -114,7 +114,7 @@ ByVal e As EventArgs) Handles lvRoot.Resize
     End Property
     Private Sub lvRoot_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvRoot.ColumnClick
         Me.Cursor = Cursors.WaitCursor
-        lvRootItemSorter.ColumnToSort = e.Column
+        lvRootItemSorter.SortColumn = e.Column
         lvRoot.Sort()
         Me.Cursor = Cursors.Default
     End Sub

@@ -21,7 +21,7 @@ Partial Class CodeLibFBVS
                     Dim i As Integer
                     For i = 0 To Me._CodeLibViewer.tbRoot.TabPages.Count - 1
                         SaveSetting(gVariables.AppName, "Settings\GDB", "Database" & i.ToString(), CType(gVariables.collTabPages(Me._CodeLibViewer.tbRoot.TabPages(i).Text), ChildPage).dbPath)
-                        CType(gVariables.collTabPages(Me._CodeLibViewer.tbRoot.TabPages(i).Text), ChildPage).CloseDatabase()
+                        CType(gVariables.collTabPages(Me._CodeLibViewer.tbRoot.TabPages(i).Text), ChildPage).CloseConnection()
                     Next
                 End If
                 If Not gVariables.curTabPage Is Nothing Then

@@ -3,7 +3,7 @@ Imports Microsoft.Win32
 Imports System.IO
 Imports System.Text
 Imports System.Reflection
-Imports FirebirdSql.Data.Firebird
+Imports FirebirdSql.Data.FirebirdClient
 Imports ICSharpCode.SharpZipLib.Zip.Compression.Streams
 Imports ICSharpCode.TextEditor
 Imports ICSharpCode.TextEditor.Document
@@ -52,6 +52,9 @@ Partial Public Class CodeLibFBVS
             _AddInCtrl = oObj
             oObj = _AddInCtrl.HostUserControl(Assembly.GetExecutingAssembly().Location, "CodeLibFBVS.CodeLibViewer")
             Me._CodeLibViewer = oObj
+            AddHandler Me._CodeLibViewer.tbRoot.SelectedIndexChanged, AddressOf tbRoot_SelectedIndexChanged
+            Call EditorSettings(Me._CodeLibViewer.tacCode)
+            Call tvInitialize()
             gVariables.ViewerWindow.Visible = False
         Catch err As Exception
         End Try
@@ -138,13 +141,13 @@ Partial Public Class CodeLibFBVS
             .AddRange(New TreeNode() {New TreeNode("Code Library", 14, 14)})
         End With
         If Not gVariables.curTabPage Is Nothing Then
-            If Not gVariables.curTabPage.CodeItemsLV Is Nothing Then
-                gVariables.curTabPage.CodeItemsLV.Items.Clear()
-                gVariables.curTabPage.CodeItemsLV.Invalidate()
+            If Not gVariables.curTabPage.lvRoot Is Nothing Then
+                gVariables.curTabPage.lvRoot.Items.Clear()
+                gVariables.curTabPage.lvRoot.Invalidate()
             End If
         End If
-        Me._CodeLibSearch.SearchLVFB.Items.Clear()
-        Me._CodeLibSearch.SearchLVFB.Invalidate()
+        Me._CodeLibSearch.lvSearch.Items.Clear()
+        Me._CodeLibSearch.lvSearch.Invalidate()
         gVariables.strMDB = ""
         Call OnMouseSelect()
     End Sub
@@ -210,6 +213,13 @@ Partial Public Class CodeLibFBVS
 #End Region
 
 #Region " --- Toolbar --- "
+    Private Sub LoadToolBarImages()
+        ' Each button shows the ToolBarImages resource named by its Tag.
+        For Each tbb As ToolBarButton In New ToolBarButton() {Me.tbbOpen, Me.tbbClose, Me.tbbSearch}
+            imageList2.Images.Add(GetImage(CStr(tbb.Tag)))
+            tbb.ImageIndex = imageList2.Images.Count - 1
+        Next
+    End Sub
     Private Sub tvInitialize(Optional ByVal ActivateTab As String = "")
         If ActivateTab = "" Then
             ActivateTab = GetSetting(gVariables.AppName, "Settings", "TabPage", "0")
@@ -221,19 +231,14 @@ Partial Public Class CodeLibFBVS
 
 #Region " --- Menus --- "
     Private Sub miClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miClose.Click
-        Dim i As Integer = gVariables.collTabPages.Count
-        ' The count is taken once, so exactly that many close calls run even as closing changes
-        ' the collection.
-        For iCount As Integer = 0 To i - 1
-            Call NewMDBConnect(gVariables.strMDB, False)
-        Next
+        Call NewMDBConnect(gVariables.strMDB, False)
     End Sub
     Private Sub tbRoot_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         If Me._CodeLibViewer.tbRoot.SelectedIndex <> -1 Then
             ' The page is re-resolved only on a real tab change or when it has no list yet.
             ' curTabPage must already be set here, because it is read before the lookup. A failed
             ' lookup is swallowed and the previous page stays current.
-            If gVariables.curTabPage.CodeItemsLV Is Nothing OrElse Me.tbRootSelectedIndex <> Me._CodeLibViewer.tbRoot.SelectedIndex Then
+            If gVariables.curTabPage.lvRoot Is Nothing OrElse Me.tbRootSelectedIndex <> Me._CodeLibViewer.tbRoot.SelectedIndex Then
                 Me.tbRootSelectedIndex = Me._CodeLibViewer.tbRoot.SelectedIndex
                 Try
                     gVariables.curTabPage = CType(gVariables.collTabPages(Me._CodeLibViewer.tbRoot.TabPages.Item(tbRootSelectedIndex).Text), ChildPage)
@@ -284,7 +289,7 @@ Partial Public Class CodeLibFBVS
                             If cp.arrNodePass.IndexOf(nodePass) > -1 Then
                                 Dim pf As New frmPassword(frmPassword.Mode.CheckPass)
                                 pf.Text = "Node Password Protection"
-                                pf.Label1.Text = "Node '" & e.Node.Text & "' is password protected."
+                                pf.lblMsg.Text = "Node '" & e.Node.Text & "' is password protected."
                                 Dim dlgPass As DialogResult = pf.ShowDialog
                                 Select Case dlgPass
                                     Case DialogResult.OK
@@ -293,7 +298,7 @@ Partial Public Class CodeLibFBVS
                                         ' Nothing and the selection is cancelled.
                                         gVariables.FbComm = New FbCommand("SELECT Description FROM CodeItems WHERE ID=@ID AND ""Password""=@Password", cp.fbConn)
                                         gVariables.FbComm.Parameters.Add("@ID", nodePass)
-                                        gVariables.FbComm.Parameters.Add("@Password", gVariables.Encrypt(pf.txtPass.Text.Trim, gVariables.EncryptionKey))
+                                        gVariables.FbComm.Parameters.Add("@Password", gVariables.Encrypt(pf.tbNew.Text.Trim, gVariables.EncryptionKey))
                                         If gVariables.FbComm.ExecuteScalar Is Nothing Then
                                             e.Cancel = True
                                             MessageBox.Show("'" & e.Node.Text & "' Password is incorrect.", "Node Password Protection", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -319,6 +324,69 @@ Partial Public Class CodeLibFBVS
     Private Sub tvCodeItems1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvCodeItems.AfterSelect
         Call OnMouseSelect()
         Me.tvCodeItems.Select()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the selected node: the root or a database node shows the database list, an item node
+    ''' its notes, code, files, related items and child nodes.
+    ''' </summary>
+    Private Sub OnMouseSelect()
+        Dim tn As TreeNode = Me.tvCodeItems.SelectedNode
+        If tn Is Nothing Then Exit Sub
+        If Not tn.Parent Is Nothing Then
+            ' The node's database becomes the current one, and its tab the selected one.
+            gVariables.curTabPage = CType(gVariables.collTabPages(Split(tn.FullPath, "\")(1)), ChildPage)
+            gVariables.strMDB = gVariables.curTabPage.Text
+            gVariables.mdbPath = gVariables.curTabPage.dbPath
+            Me._CodeLibViewer.tbRoot.SelectedTab = gVariables.curTabPage
+        End If
+        If tn.Tag Is Nothing OrElse CType(tn.Tag, Integer) = 0 Then
+            Call ShowCommon("tbRoot")
+            Exit Sub
+        End If
+        Dim ID As Integer = CType(tn.Tag, Integer)
+        ' The same node again keeps what is shown.
+        If ID <> PrevNodeTag OrElse gVariables.strMDB <> PrevNodeDB Then
+            Call ClearContents()
+            With ReadItem("SELECT Notes, Code FROM CodeItems WHERE ID = @ID", ID)
+                If .Read Then
+                    If .Item("Notes").ToString() <> "" Then Me._CodeLibViewer.rtbNotes.Rtf = StrFromBase64(.Item("Notes").ToString())
+                    Me._CodeLibViewer.tacCode.Text = .Item("Code").ToString()
+                End If
+            End With
+            Call CloseReader()
+            With ReadItem("SELECT ID, FileName, DateModified, DateAdded, FileSize FROM CodeFiles WHERE CodeID = @ID", ID)
+                Do While .Read
+                    Call AddFile(.Item("FileName").ToString(), CType(.Item("ID"), Integer), .Item("DateModified").ToString(), .Item("DateAdded").ToString(), CType(.Item("FileSize"), Long))
+                Loop
+            End With
+            Call CloseReader()
+            With ReadItem("SELECT c.ID, c.Description FROM CodeDependencies d JOIN CodeItems c ON c.ID = d.DependencyID WHERE d.CodeID = @ID AND c.bDelete = 0", ID)
+                Do While .Read
+                    Me._CodeLibViewer.lvDependencies.Items.Add(.Item("Description").ToString()).Tag = CType(.Item("ID"), Integer)
+                Loop
+            End With
+            Call CloseReader()
+            For Each child As TreeNode In tn.Nodes
+                Call AddListViewViewer(child.Text, CType(child.Tag, Integer))
+            Next
+            PrevNodeTag = ID
+            PrevNodeDB = gVariables.strMDB
+        End If
+        Call ShowCommon("tbContent")
+    End Sub
+
+    ''' <summary>Runs a query of the current database on the item ID through gVariables.</summary>
+    Private Function ReadItem(ByVal sql As String, ByVal ID As Integer) As FbDataReader
+        gVariables.FbComm = New FbCommand(sql, gVariables.curTabPage.FbConn)
+        gVariables.FbComm.Parameters.Add("@ID", ID)
+        gVariables.FbReader = gVariables.FbComm.ExecuteReader()
+        Return gVariables.FbReader
+    End Function
+
+    Private Sub CloseReader()
+        gVariables.FbReader.Close()
+        gVariables.FbComm.Dispose()
     End Sub
 
     ''' <summary>
@@ -383,7 +451,7 @@ Partial Public Class CodeLibFBVS
 #Region " --- Restore Tree Structure for ListView --- "
     Private Sub AddListviewSub(ByVal tab As ChildPage, ByVal tn As TreeNode, ByVal bChild As Boolean, ByVal ID As String)
         Dim lvi As ListViewItem
-        Dim ListItems As ListView.ListViewItemCollection = tab.CodeItemsLV.Items
+        Dim ListItems As ListView.ListViewItemCollection = tab.lvRoot.Items
         lvi = ListItems.Add(tn.Text)
         With lvi
             .Tag = tn.Tag
@@ -420,14 +488,14 @@ Partial Public Class CodeLibFBVS
     End Sub
 
     Private Sub AddListViewViewer(ByVal caller As String, ByVal ID As Integer)
-        Dim LVI As ListViewItem = Me._CodeLibViewer.lvViewer.Items.Add(caller)
+        Dim LVI As ListViewItem = Me._CodeLibViewer.lvChildParent.Items.Add(caller)
         With LVI
             .Tag = ID
         End With
     End Sub
 
     Private Sub AddFile(ByVal caller As String, ByVal FileOrNoteID As Integer, ByVal type As String, ByVal ext As String, ByVal size As Long)
-        With Me._CodeLibViewer.lvFiles.Items
+        With Me._CodeLibViewer.lvFile.Items
             ' gVariables.fileLVI ends up at the last file added; ClearContents resets it when the
             ' list is emptied.
             gVariables.fileLVI = .Add(caller)
@@ -451,12 +519,12 @@ Partial Public Class CodeLibFBVS
     Private Sub LVDelete(ByVal CodeID As String)
         Dim i As Integer = 0
         Dim lvCount As Integer
-        For lvCount = 0 To _CodeLibSearch.SearchLVFB.Items.Count - 1
+        For lvCount = 0 To _CodeLibSearch.lvSearch.Items.Count - 1
             ' Index i moves on only when nothing was removed, because Remove shifts later items
             ' down one place. The loop bound is fixed at the starting count, so each original item
             ' is checked once.
-            If _CodeLibSearch.SearchLVFB.Items(i).SubItems(1).Text = CodeID Then
-                _CodeLibSearch.SearchLVFB.Items(i).Remove()
+            If _CodeLibSearch.lvSearch.Items(i).SubItems(1).Text = CodeID Then
+                _CodeLibSearch.lvSearch.Items(i).Remove()
             Else
                 i += 1
             End If
@@ -465,20 +533,20 @@ Partial Public Class CodeLibFBVS
 
     Private Sub OnTreeView1Update(ByVal caller As TreeNode)
         Dim bOmitLeaf As Boolean
-        gVariables.curTabPage.CodeItemsLV.BeginUpdate()
+        gVariables.curTabPage.lvRoot.BeginUpdate()
         Dim i As Integer
-        For i = 0 To gVariables.curTabPage.CodeItemsLV.Items.Count - 1
-            If gVariables.curTabPage.CodeItemsLV.Items.Item(i).Tag.ToString() = caller.Tag.ToString() Then
-                Dim CodeNoteID As String = gVariables.curTabPage.CodeItemsLV.Items.Item(i).SubItems(2).Text
+        For i = 0 To gVariables.curTabPage.lvRoot.Items.Count - 1
+            If gVariables.curTabPage.lvRoot.Items.Item(i).Tag.ToString() = caller.Tag.ToString() Then
+                Dim CodeNoteID As String = gVariables.curTabPage.lvRoot.Items.Item(i).SubItems(2).Text
                 ' The replacement keeps the old ID column and leaf state. Exit For matters because
                 ' indexes shift after Remove.
-                If gVariables.curTabPage.CodeItemsLV.Items.Item(i).ImageIndex = 5 Then bOmitLeaf = True
-                gVariables.curTabPage.CodeItemsLV.Items.Item(i).Remove()
+                If gVariables.curTabPage.lvRoot.Items.Item(i).ImageIndex = 5 Then bOmitLeaf = True
+                gVariables.curTabPage.lvRoot.Items.Item(i).Remove()
                 Call AddListviewSub(gVariables.curTabPage, caller, bOmitLeaf, CodeNoteID)
                 Exit For
             End If
         Next
-        gVariables.curTabPage.CodeItemsLV.EndUpdate()
+        gVariables.curTabPage.lvRoot.EndUpdate()
 
     End Sub
 
@@ -532,6 +600,97 @@ Partial Public Class CodeLibFBVS
                 NewMDBConnect(OpenFileDialog1.FileNames(i), True)
             Next
         End If
+    End Sub
+
+    ''' <summary>
+    ''' With a file's path, opens that database: a tab in the viewer listing its items and a node
+    ''' with the items nested under it. With a page name, or "" for the current one, closes it.
+    ''' </summary>
+    Public Sub NewMDBConnect(ByVal caller As String, ByVal bUser As Boolean)
+        Dim cp As ChildPage
+        If caller = "" Then caller = gVariables.strMDB
+        If gVariables.collTabPages.Contains(caller) Then
+            cp = CType(gVariables.collTabPages(caller), ChildPage)
+            cp.CloseConnection()
+            Me.tvCodeItems.Nodes(0).Nodes.Remove(CType(cp.collNodes("0"), TreeNode))
+            gVariables.collTabPages.Remove(caller)
+            gVariables.htPassword.Remove(caller)
+            Call LVDelete(caller)
+            Me._CodeLibViewer.tbRoot.TabPages.Remove(cp)
+            cp.Dispose()
+            ' The tab that remains becomes the current database.
+            gVariables.curTabPage = CType(Me._CodeLibViewer.tbRoot.SelectedTab, ChildPage)
+            If gVariables.curTabPage Is Nothing Then
+                gVariables.strMDB = ""
+                gVariables.mdbPath = ""
+            Else
+                gVariables.strMDB = gVariables.curTabPage.Text
+                gVariables.mdbPath = gVariables.curTabPage.dbPath
+            End If
+            Me.tbRootSelectedIndex = Me._CodeLibViewer.tbRoot.SelectedIndex
+            Exit Sub
+        End If
+
+        Dim pageName As String = Path.GetFileName(caller)
+        If gVariables.collTabPages.Contains(pageName) Then Exit Sub
+        cp = New ChildPage(Me)
+        cp.Text = pageName
+        cp.dbPath = caller
+        gVariables.htPassword(pageName) = ";Password=masterkey"
+        gVariables.strMDB = pageName
+        Try
+            cp.PortConnection()
+        Catch ex As Exception
+            gVariables.htPassword.Remove(pageName)
+            gVariables.strMDB = If(gVariables.curTabPage Is Nothing, "", gVariables.curTabPage.Text)
+            MessageBox.Show(ex.Message, "[" & ex.Source & "] Error! :-(", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End Try
+        gVariables.mdbPath = caller
+        gVariables.curTabPage = cp
+        gVariables.collTabPages.Add(cp, pageName)
+
+        Dim dbNode As New TreeNode(pageName, 0, 0)
+        dbNode.Tag = 0
+        cp.collNodes.Add(dbNode, "0")
+        Dim items As New ArrayList
+        gVariables.FbComm = New FbCommand("SELECT ID, ParentID, Description, bChild, DateAdded, ""Password"" FROM CodeItems WHERE bDelete = 0", cp.FbConn)
+        gVariables.FbReader = gVariables.FbComm.ExecuteReader()
+        With gVariables.FbReader
+            Do While .Read
+                Dim tn As New TreeNode(.Item("Description").ToString())
+                tn.Tag = CType(.Item("ID"), Integer)
+                cp.collNodes.Add(tn, CStr(tn.Tag))
+                items.Add(New Object() {tn, CStr(.Item("ParentID")), CType(.Item("bChild"), Boolean), .Item("DateAdded").ToString()})
+                If .Item("Password").ToString() <> "" Then cp.arrNodePass.Add(tn.Tag)
+            Loop
+        End With
+        Call CloseReader()
+        ' Each item goes under its parent; a top item, or one whose parent is gone, under the database.
+        For Each item As Object() In items
+            If cp.collNodes.Contains(item(1)) Then
+                CType(cp.collNodes(item(1)), TreeNode).Nodes.Add(CType(item(0), TreeNode))
+            Else
+                dbNode.Nodes.Add(CType(item(0), TreeNode))
+            End If
+        Next
+        For Each item As Object() In items
+            Dim tn As TreeNode = CType(item(0), TreeNode)
+            If tn.Nodes.Count = 0 Then
+                tn.ImageIndex = 5
+                tn.SelectedImageIndex = 6
+            End If
+            Call AddListviewSub(cp, tn, CType(item(2), Boolean), CStr(item(3)))
+        Next
+        Me.tvCodeItems.Nodes(0).Nodes.Add(dbNode)
+        Me.tvCodeItems.Nodes(0).Expand()
+        Me._CodeLibViewer.tbRoot.TabPages.Add(cp)
+        Me._CodeLibViewer.tbRoot.SelectedTab = cp
+    End Sub
+
+    ''' <summary>Reopens a database of the last session.</summary>
+    Private Sub AddToMRUList(ByVal dbFile As String, ByVal bUser As Boolean)
+        Call NewMDBConnect(dbFile, bUser)
     End Sub
 #End Region
 
@@ -610,9 +769,9 @@ Partial Public Class CodeLibFBVS
         Me.sqlStr = Me.sqlStr & " OR a.Code CONTAINING @Keyword3"
         Me.sqlStr = Me.sqlStr & ")"
 
-        Me._CodeLibSearch.SearchLVFB.Items.Clear()
-        Me._CodeLibSearch.SearchLVFB.Invalidate()
-        Me._CodeLibSearch.SearchLVFB.BeginUpdate()
+        Me._CodeLibSearch.lvSearch.Items.Clear()
+        Me._CodeLibSearch.lvSearch.Invalidate()
+        Me._CodeLibSearch.lvSearch.BeginUpdate()
 
         Dim dd As IDictionaryEnumerator = fbDBs.GetEnumerator()
         Dim k As Integer = 1
@@ -637,7 +796,7 @@ Partial Public Class CodeLibFBVS
                     ' Columns end up as Description, then database page name, then DateAdded. The
                     ' record ID becomes the item Tag and bChild picks the leaf icon. The
                     ' double-click handler relies on the page name being in the second column.
-                    Call AddListView(Me._CodeLibSearch.SearchLVFB, (gVariables.FbReader("Description")).ToString(), CStr(dd.Key), gVariables.FbReader("DateAdded").ToString(), CType(gVariables.FbReader("ID"), Integer), CType(gVariables.FbReader("bChild"), Boolean))
+                    Call AddListView(Me._CodeLibSearch.lvSearch, (gVariables.FbReader("Description")).ToString(), CStr(dd.Key), gVariables.FbReader("DateAdded").ToString(), CType(gVariables.FbReader("ID"), Integer), CType(gVariables.FbReader("bChild"), Boolean))
                     i += 1
                 Loop
             Catch ex As Exception
@@ -654,7 +813,7 @@ Partial Public Class CodeLibFBVS
             gVariables.Caption = gVariables.Caption.Substring(0, 50) & "..."
         End If
         gVariables.SearchWindow.Caption = gVariables.Caption
-        Call Me._CodeLibSearch.SearchLVFB.EndUpdate()
+        Call Me._CodeLibSearch.lvSearch.EndUpdate()
         Call Me.cbSearch.Focus()
         Call gVariables.applicationObject.StatusBar.Progress(False, String.Empty, 0, 0)
     End Sub
@@ -694,16 +853,16 @@ Partial Public Class CodeLibFBVS
 
 #Region " -- CLEAR ATTACHMENT CONTENTS ON INIT --- "
     Private Sub ClearContents()
-        Me._CodeLibViewer.txtNotes.Clear()
-        Me._CodeLibViewer.txtCode.Text = ""
-        Me._CodeLibViewer.lvFiles.Items.Clear()
-        Me._CodeLibViewer.lvFiles.Invalidate()
+        Me._CodeLibViewer.rtbNotes.Clear()
+        Me._CodeLibViewer.tacCode.Text = ""
+        Me._CodeLibViewer.lvFile.Items.Clear()
+        Me._CodeLibViewer.lvFile.Invalidate()
         gVariables.fileLVI = Nothing
 
-        Me._CodeLibViewer.lvRelated.Items.Clear()
-        Me._CodeLibViewer.lvRelated.Invalidate()
-        Me._CodeLibViewer.lvViewer.Items.Clear()
-        Me._CodeLibViewer.lvViewer.Invalidate()
+        Me._CodeLibViewer.lvDependencies.Items.Clear()
+        Me._CodeLibViewer.lvDependencies.Invalidate()
+        Me._CodeLibViewer.lvChildParent.Items.Clear()
+        Me._CodeLibViewer.lvChildParent.Invalidate()
     End Sub
 #End Region
 End Class

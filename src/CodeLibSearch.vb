@@ -53,7 +53,7 @@ Public Class CodeLibSearch
 
     Private Sub lvSearch_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvSearch.ColumnClick
         Me.Cursor = Cursors.WaitCursor
-        lvSearchItemSorter.Column = e.Column
+        lvSearchItemSorter.SortColumn = e.Column
         lvSearch.Sort()
         lvSearchPrevSortColumn = e.Column
         Me.Cursor = Cursors.Default

@@ -1,5 +1,5 @@
 Imports System.IO
-Imports FirebirdSql.Data.Firebird
+Imports FirebirdSql.Data.FirebirdClient
 Imports ICSharpCode.TextEditor
 
 <System.Runtime.InteropServices.ProgId("CodeLibFBVS.CodeLibViewer"), _
@@ -33,7 +33,7 @@ Partial Public Class CodeLibViewer
     ls(1) = ListViewItemComparer.ComparerMode.DateTime
     ls(2) = ListViewItemComparer.ComparerMode.DateTime
     ls(3) = ListViewItemComparer.ComparerMode.Integer
-    Me.lvFileItemSorter.ColumnModes = ls
+    Me.lvFileItemSorter.ComparerModes = ls
     Me.lvFile.ListViewItemSorter = Me.lvFileItemSorter
   End Sub
 
@@ -91,7 +91,7 @@ Partial Public Class CodeLibViewer
             Dim icon As MessageBoxIcon = MessageBoxIcon.Question
             dlgResult = MessageBox.Show(msg, title, buttons, icon)
             If dlgResult = DialogResult.Yes Then
-              gVariables.FbComm = New FbCommand("DELETE FROM CodeFiles WHERE ID=@ID", gVariables.curTabPage.AppFBConn)
+              gVariables.FbComm = New FbCommand("DELETE FROM CodeFiles WHERE ID=@ID", gVariables.curTabPage.FbConn)
               ' Tag must hold the integer CodeFiles ID of the row.
               gVariables.FbComm.Parameters.Add(New FbParameter("@ID", CInt(gVariables.fileLVI.Tag)))
               gVariables.FbComm.ExecuteNonQuery()
@@ -122,7 +122,7 @@ Partial Public Class CodeLibViewer
   Private Sub RemoveFile(Optional ByVal index As Integer = 0)
     ' index is a position in SelectedItems, not in Items.
     gVariables.fileLVI = Nothing
-    gVariables.FbComm = New FbCommand("DELETE FROM CodeFiles WHERE ID=@ID", gVariables.curTabPage.AppFBConn)
+    gVariables.FbComm = New FbCommand("DELETE FROM CodeFiles WHERE ID=@ID", gVariables.curTabPage.FbConn)
     gVariables.FbComm.Parameters.Add(New FbParameter("@ID", CInt(lvFile.SelectedItems(index).Tag)))
     gVariables.FbComm.ExecuteNonQuery()
     If Not gVariables.FbComm Is Nothing Then
@@ -280,7 +280,7 @@ Partial Public Class CodeLibViewer
 
     ' The quoted identifier makes Firebird match the column name exactly as written.
     gVariables.FbComm = New FbCommand("SELECT ""File"" FROM " & tableName & " WHERE ID = @ID", _
-                                       gVariables.curTabPage.AppFBConn)
+                                       gVariables.curTabPage.FbConn)
     gVariables.FbComm.Parameters.Add(New FbParameter("@ID", id))
     gVariables.FbReader = gVariables.FbComm.ExecuteReader(CommandBehavior.SingleResult)
 

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On 
 
-Imports Microsoft.Office.Core
+Imports Microsoft.VisualStudio.CommandBars
 Imports EnvDTE
 Imports System.Windows.Forms
 
@@ -248,7 +248,7 @@ Public Class Connect
                                 ' creation is tried once more. A second failure falls to the outer
                                 ' Catch. The DLL name is relative, so it resolves against the
                                 ' process's working directory and search path.
-                                Dim proc As Process = New Process()
+                                Dim proc As System.Diagnostics.Process = New System.Diagnostics.Process()
                                 proc.StartInfo.FileName = "regsvr32"
                                 proc.StartInfo.Arguments = "/s VSUserControlHost.dll"
                                 proc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
@@ -266,7 +266,7 @@ Public Class Connect
                             _CodeLibFBVSX = h.HostUserControl(System.Reflection.Assembly.GetExecutingAssembly.Location, "CodeLibFBVS.CodeLibFBVS")
                             gVariables._CodeLibFBVS = DirectCast(_CodeLibFBVSX, CodeLibFBVS)
                             gVariables.ContentsWindow.Visible = True
-                            gVariables._CodeLibFBVS.SetupUi()
+                            gVariables._CodeLibFBVS.loadAddInControls()
 
                         Catch nix As NotImplementedException
                             ' A NotImplementedException gets exactly one full retry. A second one

@@ -19,7 +19,7 @@ Public Class frmPassword
     Private _Mode As Mode = Mode.SetupPass
 
     Private Sub btnApply_Click2(ByVal sender As System.Object, _
-                                ByVal e As System.EventArgs)
+                                ByVal e As System.EventArgs) Handles btnOK.Click
         Select Case _Mode
             Case Mode.SetupPass
                 ' Both entries are trimmed, so surrounding spaces are ignored; two empty entries
@@ -90,7 +90,7 @@ Public Class frmPassword
         End If
     End Sub
 
-    Private Sub tbNew_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub tbNew_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tbNew.KeyDown
         Select Case e.KeyCode
             Case Keys.Return
                 btnApply_Click2(Me, Nothing)
