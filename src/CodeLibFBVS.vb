@@ -683,6 +683,7 @@ Partial Public Class CodeLibFBVS
             Call AddListviewSub(cp, tn, CType(item(2), Boolean), CStr(item(3)))
         Next
         Me.tvCodeItems.Nodes(0).Nodes.Add(dbNode)
+        Me.tvCodeItems.Sort()
         Me.tvCodeItems.Nodes(0).Expand()
         Me._CodeLibViewer.tbRoot.TabPages.Add(cp)
         Me._CodeLibViewer.tbRoot.SelectedTab = cp

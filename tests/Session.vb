@@ -57,7 +57,7 @@ Public Class Session
 
     ''' <summary>
     ''' A library with the items Strings (1) holding Reverse (2, with two files, a missing linked
-    ''' one, and Trim as its dependency) and Trim (3), and Secret (4), locked with "pw".
+    ''' one, and Trim as its dependency) and Trim (3), a deleted item (5), and Secret (4), locked with "pw".
     ''' </summary>
     Public Function MakeDatabase(ByVal name As String) As String
         Dim file As String = Path.Combine(Folder, name)
@@ -65,7 +65,7 @@ Public Class Session
         FbConnection.CreateDatabase(connection)
         Using cn As New FbConnection(connection)
             cn.Open()
-            Dim script As New FbScript(IO.File.ReadAllText("CodeLibrary.sql"))
+            Dim script As New FbScript(IO.File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CodeLibrary.sql")))
             script.Parse()
             Dim batch As New FbBatchExecution(cn)
             batch.AppendSqlStatements(script)
@@ -80,6 +80,8 @@ Public Class Session
             IO.File.WriteAllText(Path.Combine(Folder, "linked.txt"), "linked file")
             Run(cn, files, 2, Path.Combine(Folder, "linked.txt"), New Date(2021, 1, 2), 11, Nothing)
             Run(cn, files, 3, Path.Combine(Folder, "gone.txt"), New Date(2019, 1, 2), 0, Nothing)
+            Run(cn, item, 5, 1, "Old reverse", 1, "", "", "", "")
+            Run(cn, "UPDATE CodeItems SET bDelete = 1 WHERE ID = @ID", 5)
             Run(cn, "INSERT INTO CodeDependencies (CodeID, DependencyID) VALUES (@CodeID, @DependencyID)", 2, 3)
         End Using
         Return file
@@ -104,6 +106,13 @@ Public Class Session
         End Using
         Return Convert.ToBase64String(buffer.ToArray())
     End Function
+
+    ''' <summary>Chooses files in the open dialog that shows, as a user types their names and presses Open.</summary>
+    Public Shared Sub ChooseFiles(ByVal dialog As FileDialog, ByVal ParamArray files As String())
+        Dim field As Func(Of String, Object) = Function(name) GetType(FileDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
+        CType(field("fileNameComboBox"), ComboBox).Text = String.Join(" ", files.Select(Function(f) """" & f & """"))
+        CType(field("openSaveButton"), Button).PerformClick()
+    End Sub
 
     ''' <summary>Queues answers for the next modal dialogs, in the order they show.</summary>
     Public Sub Answer(ByVal ParamArray steps As Action(Of Form)())
