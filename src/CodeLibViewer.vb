@@ -70,9 +70,9 @@ Partial Public Class CodeLibViewer
       ' FocusedItem is used here, which may differ from the selection that ExtractFiles walks.
       If lvFile.Focused Then
         gVariables.fileLVI = lvFile.FocusedItem
-        ' A colon after the first character means a disk path, which is opened in place. Otherwise
+        ' A full disk path is a linked file, which is opened in place. Otherwise
         ' the file is extracted from the database first.
-        If gVariables.fileLVI.SubItems(0).Text.IndexOf(":"c) > 0 Then
+        If Path.IsPathRooted(gVariables.fileLVI.SubItems(0).Text) Then
           fiFile = New FileInfo(gVariables.fileLVI.SubItems(0).Text)
           diFile = New DirectoryInfo(gVariables.fileLVI.SubItems(0).Text)
           ' The path may name a folder as well as a file, and Process.Start opens either.
@@ -204,9 +204,9 @@ Partial Public Class CodeLibViewer
         Exit For
       End If
       dlgResult = DialogResult.Yes
-      ' A colon after the first character marks a full disk path such as "C:\dir\a.txt". A bare
+      ' A full disk path such as "C:\dir\a.txt" marks a linked file. A bare
       ' name marks a file stored in the database.
-      If lv.SelectedItems(i).Text.IndexOf(":"c) > 0 Then
+      If Path.IsPathRooted(lv.SelectedItems(i).Text) Then
         fiFile = New FileInfo(lv.SelectedItems(i).Text)
         If fiFile.Exists Then
           ' targetFile is set only when the source exists, and the copy below runs only on that
@@ -239,7 +239,7 @@ Partial Public Class CodeLibViewer
       If dlgResult = DialogResult.Yes Then
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         Dim itemText As String = lv.SelectedItems(i).Text
-        If itemText.IndexOf(":"c) > 0 Then
+        If Path.IsPathRooted(itemText) Then
           Try
             ' Overwrite is allowed because the user confirmed it. Errors are shown and the loop
             ' goes on.

@@ -122,11 +122,15 @@ Public Class Session
     End Sub
 
     Public Shared Function Press(ByVal result As DialogResult) As Action(Of Form)
-        Return Sub(dialog) dialog.DialogResult = result
+        ' A common dialog shows the same form again, still holding its last result.
+        Return Sub(dialog)
+                   dialog.DialogResult = DialogResult.None
+                   dialog.DialogResult = result
+               End Sub
     End Function
 
     Private Sub ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles ticker.Tick
-        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f.DialogResult = DialogResult.None)
+        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
         If dialog Is Nothing Then Return
         If answers.Count = 0 Then
             Unexpected.Add(dialog.Text)
