@@ -22,7 +22,8 @@ Public Class Ide
 
     Public Sub New()
         Text = "IDE"
-        Size = New Drawing.Size(800, 600)
+        StartPosition = FormStartPosition.Manual
+        Bounds = New Drawing.Rectangle(0, 0, 600, 600)
         Dim statusBar As New StatusStrip
         statusBar.Items.Add(Status)
         Controls.AddRange(New Control() {Document, Standard, statusBar})
@@ -137,6 +138,9 @@ Public Class DteAnswers
     ' Windows
     Public Function CreateToolWindow(ByVal addIn As AddIn, ByVal progID As String, ByVal caption As String, ByVal guidPosition As String, ByRef docObj As Object) As Window
         Dim window As New ToolWindow(CType(CreateObject(progID), Control), caption)
+        ' Beside the main window, one under the other.
+        window.StartPosition = FormStartPosition.Manual
+        window.Location = New Drawing.Point(ide.Right, ide.Top + 300 * ide.ToolWindows.Count)
         ide.ToolWindows.Add(window)
         docObj = window.Host
         Return Automation.Of(Of Window)(window)
@@ -193,7 +197,7 @@ Public Class ToolWindow
         host.Dock = DockStyle.Fill
         Controls.Add(host)
         Text = caption
-        Size = New Drawing.Size(600, 400)
+        Size = New Drawing.Size(600, 300)
     End Sub
 
     Public Property Caption() As String
