@@ -3,17 +3,12 @@ Imports CodeLibFBVS
 ' Jobs 8 and 9: searching all open databases and going to a hit.
 <Collection("IDE")>
 Public Class SearchTests
-    Private Shared Sub Search(ByVal s As Session, ByVal keyword As String)
-        s.Library.cbSearch.Text = keyword
-        Session.Fire(s.Library.ToolBar1, "OnButtonClick", New ToolBarButtonClickEventArgs(s.Library.tbbSearch))
-    End Sub
-
     <Fact>
     Public Sub SearchListsTheHitsOfEveryDatabaseAndKeepsTheKeyword()
         Using s As New Session()
             s.Library.NewMDBConnect(s.MakeDatabase("one.GDB"), True)
             s.Library.NewMDBConnect(s.MakeDatabase("two.GDB"), True)
-            Search(s, "REVERSE")
+            s.Search("REVERSE")
             Dim hits = s.SearchList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text & "|" & i.SubItems(1).Text).OrderBy(Function(h) h)
             Assert.Equal({"Reverse|one.GDB", "Reverse|two.GDB"}, hits)
             Assert.Equal(Date.Today, CDate(s.SearchList.Items(0).SubItems(2).Text).Date)
@@ -21,13 +16,13 @@ Public Class SearchTests
             Assert.True(s.Ide.ToolWindows(2).Visible)
             Assert.Equal("", s.Ide.Status.Text)
             ' Found in the notes and in the code, each new keyword put once at the top of the combo.
-            Search(s, "helpers")
+            s.Search("helpers")
             Assert.Equal({"Strings", "Strings"}, s.SearchList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
-            Search(s, "text.Trim")
-            Search(s, "REVERSE")
+            s.Search("text.Trim")
+            s.Search("REVERSE")
             Assert.Equal({"text.Trim", "helpers", "REVERSE"}, s.Library.cbSearch.Items.Cast(Of String)())
             ' An empty keyword does nothing.
-            Search(s, "  ")
+            s.Search("  ")
             Assert.Equal(2, s.SearchList.Items.Count)
             Assert.Equal(3, s.Library.cbSearch.Items.Count)
             ' Closing a database takes its hits away.
@@ -41,7 +36,7 @@ Public Class SearchTests
         Using s As New Session()
             s.Library.NewMDBConnect(s.MakeDatabase("one.GDB"), True)
             s.Library.NewMDBConnect(s.MakeDatabase("two.GDB"), True)
-            Search(s, "text.trim")
+            s.Search("text.trim")
             Dim hit As ListViewItem = s.SearchList.Items.Cast(Of ListViewItem)().Single(Function(i) i.SubItems(1).Text = "one.GDB")
             s.SearchList.Focus()
             hit.Focused = True

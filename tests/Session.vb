@@ -16,6 +16,7 @@ Public Class Session
     Public ReadOnly Answered As New List(Of String)
     Public ReadOnly Unexpected As New List(Of String)
     Private ReadOnly answers As New Queue(Of Action(Of Form))
+    Private answering As Form
     Private WithEvents ticker As New Timer With {.Interval = 50}
 
     Public Sub New(Optional ByVal openLibrary As Boolean = True, Optional ByVal keepSettings As Boolean = False)
@@ -107,6 +108,12 @@ Public Class Session
         Return Convert.ToBase64String(buffer.ToArray())
     End Function
 
+    ''' <summary>Searches the open databases as a user does: the keyword in the combo, then Search.</summary>
+    Public Sub Search(ByVal keyword As String)
+        Library.cbSearch.Text = keyword
+        Fire(Library.ToolBar1, "OnButtonClick", New ToolBarButtonClickEventArgs(Library.tbbSearch))
+    End Sub
+
     ''' <summary>Chooses files in the open dialog that shows, as a user types their names and presses Open.</summary>
     Public Shared Sub ChooseFiles(ByVal dialog As FileDialog, ByVal ParamArray files As String())
         Dim field As Func(Of String, Object) = Function(name) GetType(FileDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
@@ -130,8 +137,11 @@ Public Class Session
     End Function
 
     Private Sub ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles ticker.Tick
-        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f IsNot answering)
         If dialog Is Nothing Then Return
+        ' A dialog is answered once, until it hides.
+        answering = dialog
+        AddHandler dialog.VisibleChanged, AddressOf Hidden
         If answers.Count = 0 Then
             Unexpected.Add(dialog.Text)
             dialog.DialogResult = DialogResult.Cancel
@@ -139,6 +149,12 @@ Public Class Session
             Answered.Add(dialog.Text)
             answers.Dequeue()(dialog)
         End If
+    End Sub
+
+    Private Sub Hidden(ByVal sender As Object, ByVal e As EventArgs)
+        If CType(sender, Form).Visible Then Return
+        RemoveHandler CType(sender, Form).VisibleChanged, AddressOf Hidden
+        answering = Nothing
     End Sub
 
     ''' <summary>Raises a control's event as a user's action would, through its protected On method.</summary>

@@ -19,8 +19,7 @@ Public Class SortTests
             Assert.Equal({"", "11", FormatNumber(12345, 0)}, Column(files, 3))
             Session.Fire(files, "OnColumnClick", New ColumnClickEventArgs(3))
             Assert.Equal({FormatNumber(12345, 0), "11", ""}, Column(files, 3))
-            s.Library.cbSearch.Text = "e"
-            Session.Fire(s.Library.ToolBar1, "OnButtonClick", New ToolBarButtonClickEventArgs(s.Library.tbbSearch))
+            s.Search("e")
             Session.Fire(s.SearchList, "OnColumnClick", New ColumnClickEventArgs(1))
             Assert.Equal(Column(s.SearchList, 1).OrderBy(Function(t) t), Column(s.SearchList, 1))
             Session.Fire(s.SearchList, "OnColumnClick", New ColumnClickEventArgs(1))
