@@ -335,9 +335,7 @@ Partial Public Class CodeLibFBVS
         If tn Is Nothing Then Exit Sub
         If Not tn.Parent Is Nothing Then
             ' The node's database becomes the current one, and its tab the selected one.
-            gVariables.curTabPage = CType(gVariables.collTabPages(Split(tn.FullPath, "\")(1)), ChildPage)
-            gVariables.strMDB = gVariables.curTabPage.Text
-            gVariables.mdbPath = gVariables.curTabPage.dbPath
+            Call SetCurrentPage(CType(gVariables.collTabPages(Split(tn.FullPath, "\")(1)), ChildPage))
             Me._CodeLibViewer.tbRoot.SelectedTab = gVariables.curTabPage
         End If
         If tn.Tag Is Nothing OrElse CType(tn.Tag, Integer) = 0 Then
@@ -619,14 +617,7 @@ Partial Public Class CodeLibFBVS
             Me._CodeLibViewer.tbRoot.TabPages.Remove(cp)
             cp.Dispose()
             ' The tab that remains becomes the current database.
-            gVariables.curTabPage = CType(Me._CodeLibViewer.tbRoot.SelectedTab, ChildPage)
-            If gVariables.curTabPage Is Nothing Then
-                gVariables.strMDB = ""
-                gVariables.mdbPath = ""
-            Else
-                gVariables.strMDB = gVariables.curTabPage.Text
-                gVariables.mdbPath = gVariables.curTabPage.dbPath
-            End If
+            Call SetCurrentPage(CType(Me._CodeLibViewer.tbRoot.SelectedTab, ChildPage))
             Me.tbRootSelectedIndex = Me._CodeLibViewer.tbRoot.SelectedIndex
             Exit Sub
         End If
@@ -687,6 +678,13 @@ Partial Public Class CodeLibFBVS
         Me.tvCodeItems.Nodes(0).Expand()
         Me._CodeLibViewer.tbRoot.TabPages.Add(cp)
         Me._CodeLibViewer.tbRoot.SelectedTab = cp
+    End Sub
+
+    ''' <summary>Makes a database, or none, the current one.</summary>
+    Private Sub SetCurrentPage(ByVal cp As ChildPage)
+        gVariables.curTabPage = cp
+        gVariables.strMDB = If(cp Is Nothing, "", cp.Text)
+        gVariables.mdbPath = If(cp Is Nothing, "", cp.dbPath)
     End Sub
 
     ''' <summary>Reopens a database of the last session.</summary>
