@@ -37,9 +37,7 @@ Public Class BrowseTests
     <Fact>
     Public Sub ClosingRemovesTheCurrentDatabaseAndCloseAllTheRest()
         Using s As New Session()
-            For Each name As String In {"one.GDB", "two.GDB", "three.GDB"}
-                s.Library.NewMDBConnect(s.MakeDatabase(name), True)
-            Next
+            s.OpenDatabases("one.GDB", "two.GDB", "three.GDB")
             Session.Fire(s.Library.ToolBar1, "OnButtonClick", New ToolBarButtonClickEventArgs(s.Library.tbbClose))
             Assert.Equal({"one.GDB", "two.GDB"}, Texts(s.Library.tvCodeItems.Nodes(0).Nodes))
             Assert.Equal(2, s.Viewer.tbRoot.TabCount)
@@ -61,8 +59,7 @@ Public Class BrowseTests
         SaveSetting(gVariables.AppName, "Settings", "TabIndent", "8")
         Using s As New Session(keepSettings:=True)
             Assert.Equal(8, s.Viewer.tacCode.TextEditorProperties.TabIndent)
-            s.Library.NewMDBConnect(s.MakeDatabase("one.GDB"), True)
-            s.Library.NewMDBConnect(s.MakeDatabase("two.GDB"), True)
+            s.OpenDatabases("one.GDB", "two.GDB")
             s.Library.tvCodeItems.SelectedNode = s.Node("one.GDB", 2)
             Assert.True(s.Viewer.tbContent.Visible)
             Assert.False(s.Viewer.tbRoot.Visible)
@@ -88,7 +85,7 @@ Public Class BrowseTests
     <Fact>
     Public Sub APasswordNodeOpensOnlyWithItsPassword()
         Using s As New Session()
-            s.Library.NewMDBConnect(s.MakeDatabase("one.GDB"), True)
+            s.OpenDatabases("one.GDB")
             Dim secret As TreeNode = s.Node("one.GDB", 4)
             Dim typePassword As Func(Of String, Action(Of Form)) = Function(password) Sub(dialog)
                                                                                           CType(dialog, frmPassword).tbNew.Text = password
@@ -117,8 +114,7 @@ Public Class BrowseTests
     <Fact>
     Public Sub ItemListsAndTabsLeadToTheirNodesAndDatabases()
         Using s As New Session()
-            s.Library.NewMDBConnect(s.MakeDatabase("one.GDB"), True)
-            s.Library.NewMDBConnect(s.MakeDatabase("two.GDB"), True)
+            s.OpenDatabases("one.GDB", "two.GDB")
             s.Viewer.tbRoot.SelectedIndex = 0
             Assert.Equal("one.GDB", gVariables.strMDB)
             Assert.Same(Page("one.GDB"), gVariables.curTabPage)
@@ -139,8 +135,7 @@ Public Class BrowseTests
         Dim folder As String
         Using s As New Session()
             folder = s.Folder
-            s.Library.NewMDBConnect(s.MakeDatabase("one.GDB"), True)
-            s.Library.NewMDBConnect(s.MakeDatabase("two.GDB"), True)
+            s.OpenDatabases("one.GDB", "two.GDB")
             SaveSetting(gVariables.AppName, "Settings", "SaveState", "True")
             s.Library.tvCodeItems.SelectedNode = s.Node("one.GDB", 3)
             s.Ide.Close()

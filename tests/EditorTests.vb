@@ -8,7 +8,7 @@ Public Class EditorTests
 
     Private Shared Function ShowReverse() As Session
         Dim s As New Session()
-        s.Library.NewMDBConnect(s.MakeDatabase("one.GDB"), True)
+        s.OpenDatabases("one.GDB")
         s.Library.tvCodeItems.SelectedNode = s.Node("one.GDB", 2)
         Return s
     End Function

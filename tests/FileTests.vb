@@ -8,7 +8,7 @@ Public Class FileTests
     End Function
 
     Private Shared Function ShowFiles(ByVal s As Session, ByVal ParamArray names As String()) As ListView
-        s.Library.NewMDBConnect(s.MakeDatabase("one.GDB"), True)
+        s.OpenDatabases("one.GDB")
         s.Library.tvCodeItems.SelectedNode = s.Node("one.GDB", 2)
         s.Viewer.tbContent.SelectedTab = s.Viewer.tpFiles
         For Each file As ListViewItem In s.Viewer.lvFile.Items

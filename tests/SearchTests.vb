@@ -6,8 +6,7 @@ Public Class SearchTests
     <Fact>
     Public Sub SearchListsTheHitsOfEveryDatabaseAndKeepsTheKeyword()
         Using s As New Session()
-            s.Library.NewMDBConnect(s.MakeDatabase("one.GDB"), True)
-            s.Library.NewMDBConnect(s.MakeDatabase("two.GDB"), True)
+            s.OpenDatabases("one.GDB", "two.GDB")
             s.Search("REVERSE")
             Dim hits = s.SearchList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text & "|" & i.SubItems(1).Text).OrderBy(Function(h) h)
             Assert.Equal({"Reverse|one.GDB", "Reverse|two.GDB"}, hits)
@@ -34,8 +33,7 @@ Public Class SearchTests
     <Fact>
     Public Sub GoingToAHitSelectsItsNodeInItsDatabase()
         Using s As New Session()
-            s.Library.NewMDBConnect(s.MakeDatabase("one.GDB"), True)
-            s.Library.NewMDBConnect(s.MakeDatabase("two.GDB"), True)
+            s.OpenDatabases("one.GDB", "two.GDB")
             s.Search("text.trim")
             Dim hit As ListViewItem = s.SearchList.Items.Cast(Of ListViewItem)().Single(Function(i) i.SubItems(1).Text = "one.GDB")
             s.SearchList.Focus()

@@ -88,6 +88,13 @@ Public Class Session
         Return file
     End Function
 
+    ''' <summary>Makes the libraries and opens them, in that order.</summary>
+    Public Sub OpenDatabases(ByVal ParamArray names As String())
+        For Each name As String In names
+            Library.NewMDBConnect(MakeDatabase(name), True)
+        Next
+    End Sub
+
     Private Shared Sub Run(ByVal cn As FbConnection, ByVal sql As String, ByVal ParamArray values As Object())
         Using cmd As New FbCommand(sql, cn)
             Dim names = System.Text.RegularExpressions.Regex.Matches(sql, "@\w+")

@@ -10,8 +10,7 @@ Public Class SortTests
     <Fact>
     Public Sub AColumnClickSortsTheFilesTheHitsAndTheItems()
         Using s As New Session()
-            s.Library.NewMDBConnect(s.MakeDatabase("one.GDB"), True)
-            s.Library.NewMDBConnect(s.MakeDatabase("two.GDB"), True)
+            s.OpenDatabases("one.GDB", "two.GDB")
             s.Library.tvCodeItems.SelectedNode = s.Node("two.GDB", 2)
             s.Viewer.tbContent.SelectedTab = s.Viewer.tpFiles
             Dim files As ListView = s.Viewer.lvFile
