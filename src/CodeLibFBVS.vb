@@ -570,6 +570,11 @@ Partial Public Class CodeLibFBVS
     End Sub
 
     Private Sub CodeLibViewer1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles _CodeLibViewer.lvDoubleClick
+        ' A file is opened as View opens it.
+        If sender Is Me._CodeLibViewer.lvFile Then
+            Me._CodeLibViewer.miView.PerformClick()
+            Exit Sub
+        End If
         ' Needs at least one selected item; its Tag is the record ID used as the collNodes key.
         Me.tvCodeItems.SelectedNode = CType(gVariables.curTabPage.collNodes(CStr(CType(sender, ListView).SelectedItems(0).Tag)), TreeNode)
     End Sub
@@ -616,8 +621,9 @@ Partial Public Class CodeLibFBVS
             Call LVDelete(caller)
             Me._CodeLibViewer.tbRoot.TabPages.Remove(cp)
             cp.Dispose()
-            ' The tab that remains becomes the current database.
+            ' The tab that remains becomes the current database, its page shown.
             Call SetCurrentPage(CType(Me._CodeLibViewer.tbRoot.SelectedTab, ChildPage))
+            If Not gVariables.curTabPage Is Nothing Then gVariables.curTabPage.Show()
             Me.tbRootSelectedIndex = Me._CodeLibViewer.tbRoot.SelectedIndex
             Exit Sub
         End If

@@ -339,7 +339,7 @@ Partial Public Class CodeLibViewer
   ' * Handles the Select All function.                  *
   '****************************************************
   Private Sub miNotesSelectAll_Click(ByVal sender As Object, ByVal e As EventArgs) Handles miNotesSelectAll.Click
-    Me.rtbNotes.SelectAll()
+    Me.rtbNotes.Select(0, Me.rtbNotes.TextLength)
   End Sub
 #End Region
 

@@ -179,10 +179,12 @@ Public Class frmFind
         End If
         '   If searchLocation = -1, then no results were found.
         If iSearchLocation <> -1 Then
+            ' The match is selected, so that it shows and the next search starts after it.
+            r.Select(iSearchLocation, sSearchString.Length)
             ' If results were found, replace the selected match.
             If sMode = "Replace" Then
-                ' RichTextBox.Find selects the match it finds, so setting SelectedText replaces
-                ' exactly that match, including one found after wrapping.
+                ' Setting SelectedText replaces exactly the selected match, including one found
+                ' after wrapping.
                 r.SelectedText = txtReplace.Text
             End If
         End If

@@ -66,8 +66,12 @@ Public Class EditorTests
             Assert.False(find.Panel3.Visible)
             find.btnFind.PerformClick()
             Assert.Equal("Return", s.Viewer.tacCode.ActiveTextAreaControl.SelectionManager.SelectedText)
-            find = OpenFind(s.Viewer.rtbNotes, "STRING")
+            find = OpenFind(s.Viewer.rtbNotes, "in")
             find.btnFind.PerformClick()
+            Assert.Equal("in", s.Viewer.rtbNotes.SelectedText)
+            Assert.Equal(14, s.Viewer.rtbNotes.SelectionStart)
+            find.btnFind.PerformClick()
+            Assert.Equal(18, s.Viewer.rtbNotes.SelectionStart)
             Assert.Equal(1, Application.OpenForms.OfType(Of frmFind)().Count())
             ' A missing text says so; an empty one is refused, also by F3.
             s.Answer(Session.Press(DialogResult.OK), Session.Press(DialogResult.OK))

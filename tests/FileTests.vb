@@ -66,7 +66,12 @@ Public Class FileTests
             files.Focus()
             Named(files, "notes.txt").Focused = True
             s.Viewer.miView.PerformClick()
-            Assert.Equal("stored file", File.ReadAllText(Path.Combine(Path.GetTempPath(), "ZipTemp", "notes.txt")))
+            Dim extracted As String = Path.Combine(Path.GetTempPath(), "ZipTemp", "notes.txt")
+            Assert.Equal("stored file", File.ReadAllText(extracted))
+            ' A double-click on a file views it too.
+            File.Delete(extracted)
+            Session.Fire(files, "OnDoubleClick", EventArgs.Empty)
+            Assert.Equal("stored file", File.ReadAllText(extracted))
             Assert.Empty(s.Unexpected)
         End Using
     End Sub

@@ -73,7 +73,7 @@ Public Class Session
             batch.Execute()
             Dim item As String = "INSERT INTO CodeItems (ID, ParentID, Description, bChild, Notes, NotesText, Code, ""Password"") VALUES (@ID, @ParentID, @Description, @bChild, @Notes, @NotesText, @Code, @Password)"
             Run(cn, item, 1, 0, "Strings", 0, Deflate("{\rtf1 Text helpers\par}"), "Text helpers", "", "")
-            Run(cn, item, 2, 1, "Reverse", 1, Deflate("{\rtf1 Reverses a string in " & name & "}"), "Reverses a string in " & name, "Dim s As String = StrReverse(text)" & vbLf & "Return s", "")
+            Run(cn, item, 2, 1, "Reverse", 1, Deflate("{\rtf1 Reverses a string in " & name & "\par}"), "Reverses a string in " & name, "Dim s As String = StrReverse(text)" & vbLf & "Return s", "")
             Run(cn, item, 3, 1, "Trim", 1, "", "", "Return text.Trim()", "")
             Run(cn, item, 4, 0, "Secret", 1, "", "", "Return key", CodeLibFBVS.gVariables.Encrypt("pw", CodeLibFBVS.gVariables.EncryptionKey))
             Dim files As String = "INSERT INTO CodeFiles (ID, CodeID, FileName, DateModified, FileSize, ""File"") VALUES (@ID, 2, @FileName, @DateModified, @FileSize, @File)"

@@ -21,7 +21,8 @@ Public Class StartTests
         Using s As New Session()
             Assert.Equal({GetType(CodeLibFBVS.CodeLibFBVS), GetType(CodeLibViewer), GetType(CodeLibSearch)}, s.Ide.ToolWindows.Select(Function(w) w.Host.Controls(0).GetType()))
             Assert.Equal({"Code Library", "Code Library Viewer", "Code Library Search"}, s.Ide.ToolWindows.Select(Function(w) w.Text))
-            s.Ide.ToolWindows(0).Visible = False
+            ' Closed by the user, the window is hidden until the button shows it.
+            s.Ide.ToolWindows(0).Close()
             s.Ide.Standard.Items(0).PerformClick()
             Assert.Equal(3, s.Ide.ToolWindows.Count)
             Assert.True(s.Ide.ToolWindows(0).Visible)

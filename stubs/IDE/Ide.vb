@@ -1,5 +1,6 @@
 ' Stands in for Visual Studio, the host that loads the add-in. It is no IDE: a main window with a
-' toolbar named "Standard", a status bar and one open document. It creates the add-in's Connect by
+' toolbar named "Standard", a status bar, one open document and the tool windows docked beside it,
+' which its close box hides. It creates the add-in's Connect by
 ' its ProgId, calls it as the host does, and answers the automation calls that the add-in makes,
 ' and no others, through Automation.
 Imports System.Runtime.Remoting.Messaging
@@ -15,6 +16,7 @@ Public Class Ide
     Public ReadOnly Status As New ToolStripStatusLabel
     ' The open document; Nothing when none is open.
     Public Document As New TextBox With {.Multiline = True, .Dock = DockStyle.Fill}
+    Public ReadOnly Docked As New Panel With {.Dock = DockStyle.Right, .Width = 600}
     Public ReadOnly Commands As New List(Of NamedCommand)
     Public ReadOnly ToolWindows As New List(Of ToolWindow)
     Public ReadOnly Dte As _DTE
@@ -23,10 +25,10 @@ Public Class Ide
     Public Sub New()
         Text = "IDE"
         StartPosition = FormStartPosition.Manual
-        Bounds = New Drawing.Rectangle(0, 0, 600, 600)
+        Bounds = New Drawing.Rectangle(0, 0, 1200, 960)
         Dim statusBar As New StatusStrip
         statusBar.Items.Add(Status)
-        Controls.AddRange(New Control() {Document, Standard, statusBar})
+        Controls.AddRange(New Control() {Document, Docked, Standard, statusBar})
         Dte = Automation.Of(Of _DTE)(New DteAnswers(Me))
         AddIn = CreateObject(AddInProgId)
         Dim custom As Array = New Object() {}
@@ -138,9 +140,11 @@ Public Class DteAnswers
     ' Windows
     Public Function CreateToolWindow(ByVal addIn As AddIn, ByVal progID As String, ByVal caption As String, ByVal guidPosition As String, ByRef docObj As Object) As Window
         Dim window As New ToolWindow(CType(CreateObject(progID), Control), caption)
-        ' Beside the main window, one under the other.
-        window.StartPosition = FormStartPosition.Manual
-        window.Location = New Drawing.Point(ide.Right, ide.Top + 300 * ide.ToolWindows.Count)
+        ' Inside the main window beside the document, one under the other.
+        window.TopLevel = False
+        window.Dock = DockStyle.Top
+        ide.Docked.Controls.Add(window)
+        window.BringToFront()
         ide.ToolWindows.Add(window)
         docObj = window.Host
         Return Automation.Of(Of Window)(window)
@@ -209,10 +213,16 @@ Public Class ToolWindow
         End Set
     End Property
 
+    ' The user's close hides the window until the add-in shows it again.
+    Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+        e.Cancel = True
+        Hide()
+    End Sub
+
     ' The hosted control is left to the add-in, which disposes it.
     Public Overloads Sub Close(ByVal saveChanges As Object)
         Controls.Remove(Host)
-        Close()
+        Dispose()
     End Sub
 End Class
 
