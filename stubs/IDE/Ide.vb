@@ -1,8 +1,7 @@
 ' Stands in for Visual Studio, the host that loads the add-in. It is no IDE: a main window with a
 ' toolbar named "Standard", a status bar, one open document and the tool windows docked beside it,
-' which its close box hides. It creates the add-in's Connect by
-' its ProgId, calls it as the host does, and answers the automation calls that the add-in makes,
-' and no others, through Automation.
+' which their close boxes hide. It creates the add-in's Connect by its ProgId, calls it as the host
+' does, and answers the automation calls that the add-in makes, and no others, through Automation.
 Imports System.Runtime.Remoting.Messaging
 Imports System.Runtime.Remoting.Proxies
 Imports EnvDTE
@@ -219,7 +218,8 @@ Public Class ToolWindow
         Hide()
     End Sub
 
-    ' The hosted control is left to the add-in, which disposes it.
+    ' The add-in's close disposes the window; the hosted control is left to the add-in, which
+    ' disposes it.
     Public Overloads Sub Close(ByVal saveChanges As Object)
         Controls.Remove(Host)
         Dispose()
