@@ -615,6 +615,8 @@ Partial Public Class CodeLibFBVS
         If gVariables.collTabPages.Contains(caller) Then
             cp = CType(gVariables.collTabPages(caller), ChildPage)
             cp.CloseConnection()
+            ' The selection moves to the root first, so it never rests on a removed node.
+            Me.tvCodeItems.SelectedNode = Me.tvCodeItems.Nodes(0)
             Me.tvCodeItems.Nodes(0).Nodes.Remove(CType(cp.collNodes("0"), TreeNode))
             gVariables.collTabPages.Remove(caller)
             gVariables.htPassword.Remove(caller)

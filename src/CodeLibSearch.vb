@@ -17,11 +17,11 @@ Public Class CodeLibSearch
 
         lvSearchItemSorter = New ListViewItemComparer()
         With lvSearchItemSorter
-            ' One String mode per column (Node, Database, Date Added), so dates sort as text. A
+            ' One mode per column (Node, Database, Date Added), so dates sort as dates. A
             ' new column needs a matching entry here.
             .ComparerModes = New ListViewItemComparer.ComparerMode() {ListViewItemComparer.ComparerMode.String, _
                                                     ListViewItemComparer.ComparerMode.String, _
-                                                    ListViewItemComparer.ComparerMode.String}
+                                                    ListViewItemComparer.ComparerMode.DateTime}
         End With
         ' The sorter can only be attached after InitializeComponent, because lvSearch does not
         ' exist before then.

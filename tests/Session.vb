@@ -59,6 +59,7 @@ Public Class Session
     ''' <summary>
     ''' A library with the items Strings (1) holding Reverse (2, with two files, a missing linked
     ''' one, and Trim as its dependency) and Trim (3), a deleted item (5), and Secret (4), locked with "pw".
+    ''' Strings and Secret were added in 2023 and 2024, the others today.
     ''' </summary>
     Public Function MakeDatabase(ByVal name As String) As String
         Dim file As String = Path.Combine(Folder, name)
@@ -76,6 +77,8 @@ Public Class Session
             Run(cn, item, 2, 1, "Reverse", 1, Deflate("{\rtf1 Reverses a string in " & name & "\par}"), "Reverses a string in " & name, "Dim s As String = StrReverse(text)" & vbLf & "Return s", "")
             Run(cn, item, 3, 1, "Trim", 1, "", "", "Return text.Trim()", "")
             Run(cn, item, 4, 0, "Secret", 1, "", "", "Return key", CodeLibFBVS.gVariables.Encrypt("pw", CodeLibFBVS.gVariables.EncryptionKey))
+            Run(cn, "UPDATE CodeItems SET DateAdded = @DateAdded WHERE ID = @ID", New Date(2023, 11, 20), 1)
+            Run(cn, "UPDATE CodeItems SET DateAdded = @DateAdded WHERE ID = @ID", New Date(2024, 3, 1), 4)
             Dim files As String = "INSERT INTO CodeFiles (ID, CodeID, FileName, DateModified, FileSize, ""File"") VALUES (@ID, 2, @FileName, @DateModified, @FileSize, @File)"
             Run(cn, files, 1, "notes.txt", New Date(2020, 1, 2), 12345, System.Text.Encoding.ASCII.GetBytes("stored file"))
             IO.File.WriteAllText(Path.Combine(Folder, "linked.txt"), "linked file")

@@ -23,6 +23,11 @@ Public Class SortTests
             Assert.Equal(Column(s.SearchList, 1).OrderBy(Function(t) t), Column(s.SearchList, 1))
             Session.Fire(s.SearchList, "OnColumnClick", New ColumnClickEventArgs(1))
             Assert.Equal("two.GDB", s.SearchList.Items(0).SubItems(1).Text)
+            Session.Fire(s.SearchList, "OnColumnClick", New ColumnClickEventArgs(2))
+            Dim added As Date() = Column(s.SearchList, 2).Select(Function(t) CDate(t)).ToArray()
+            Assert.Equal(added.OrderBy(Function(d) d), added)
+            Session.Fire(s.SearchList, "OnColumnClick", New ColumnClickEventArgs(2))
+            Assert.Equal(added.Reverse(), Column(s.SearchList, 2).Select(Function(t) CDate(t)))
             Dim items As ListView = CType(gVariables.collTabPages("two.GDB"), ChildPage).lvRoot
             Session.Fire(items, "OnColumnClick", New ColumnClickEventArgs(1))
             Assert.Equal({"Strings", "Strings", "two.GDB", "two.GDB"}, Column(items, 1))

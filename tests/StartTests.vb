@@ -35,15 +35,18 @@ Public Class StartTests
         Using s As New Session()
             Dim file As String = s.MakeDatabase("one.GDB")
             s.Library.NewMDBConnect(file, True)
+            s.OpenDatabases("two.GDB")
             SaveSetting(gVariables.AppName, "Settings", "SaveState", "True")
-            s.Library.tvCodeItems.SelectedNode = s.Node("one.GDB", 3)
+            s.Library.tvCodeItems.SelectedNode = s.Node("two.GDB", 2)
+            ' Closed with its item selected, two.GDB leaves the root selected.
+            Session.Fire(s.Library.ToolBar1, "OnButtonClick", New ToolBarButtonClickEventArgs(s.Library.tbbClose))
             s.Ide.Close()
             Assert.Empty(s.Ide.Commands)
             Assert.All(s.Ide.ToolWindows, Sub(w) Assert.True(w.IsDisposed))
             Assert.Null(gVariables.ContentsWindow)
             Assert.Equal(file, GetSetting(gVariables.AppName, "Settings\GDB", "Database0"))
-            Assert.Equal("3", GetSetting(gVariables.AppName, "Settings", "StateFBID"))
-            Assert.Equal("one.GDB", GetSetting(gVariables.AppName, "Settings", "StateFBDB"))
+            Assert.Equal("", GetSetting(gVariables.AppName, "Settings\GDB", "Database1"))
+            Assert.Equal("0", GetSetting(gVariables.AppName, "Settings", "StateFBID"))
         End Using
     End Sub
 End Class
