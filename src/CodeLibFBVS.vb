@@ -645,8 +645,7 @@ Partial Public Class CodeLibFBVS
             MessageBox.Show(ex.Message, "[" & ex.Source & "] Error! :-(", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try
-        gVariables.mdbPath = caller
-        gVariables.curTabPage = cp
+        Call SetCurrentPage(cp)
         gVariables.collTabPages.Add(cp, pageName)
 
         Dim dbNode As New TreeNode(pageName, 0, 0)
