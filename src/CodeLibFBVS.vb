@@ -358,6 +358,8 @@ Partial Public Class CodeLibFBVS
                     Call AddFile(.Item("FileName").ToString(), CType(.Item("ID"), Integer), .Item("DateModified").ToString(), .Item("DateAdded").ToString(), CType(.Item("FileSize"), Long))
                 Loop
             End With
+            ' Mono sorts as each file is added, before it has its columns; the files are sorted once all are in.
+            Me._CodeLibViewer.lvFile.Sort()
             Call CloseReader()
             With ReadItem("SELECT c.ID, c.Description FROM CodeDependencies d JOIN CodeItems c ON c.ID = d.DependencyID WHERE d.CodeID = @ID AND c.bDelete = 0", ID)
                 Do While .Read
@@ -819,6 +821,8 @@ Partial Public Class CodeLibFBVS
             gVariables.Caption = gVariables.Caption.Substring(0, 50) & "..."
         End If
         gVariables.SearchWindow.Caption = gVariables.Caption
+        ' Mono sorts as each hit is added, before it has its columns; the hits are sorted once all are in.
+        Me._CodeLibSearch.lvSearch.Sort()
         Call Me._CodeLibSearch.lvSearch.EndUpdate()
         Call Me.cbSearch.Focus()
         Call gVariables.applicationObject.StatusBar.Progress(False, String.Empty, 0, 0)

@@ -47,8 +47,9 @@ Public Class ListViewItemComparer
     End Property
 
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
-        Dim a As String = CType(x, ListViewItem).SubItems(_column).Text
-        Dim b As String = CType(y, ListViewItem).SubItems(_column).Text
+        ' Mono sorts on each Items.Add, before the new item has its subitems; a missing one is blank.
+        Dim a As String = If(_column < CType(x, ListViewItem).SubItems.Count, CType(x, ListViewItem).SubItems(_column).Text, "")
+        Dim b As String = If(_column < CType(y, ListViewItem).SubItems.Count, CType(y, ListViewItem).SubItems(_column).Text, "")
         Dim mode As ComparerMode = _mode
         If ComparerModes IsNot Nothing AndAlso _column < ComparerModes.Length Then mode = ComparerModes(_column)
         Dim result As Integer

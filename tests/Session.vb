@@ -82,8 +82,8 @@ Public Class Session
             Dim files As String = "INSERT INTO CodeFiles (ID, CodeID, FileName, DateModified, FileSize, ""File"") VALUES (@ID, 2, @FileName, @DateModified, @FileSize, @File)"
             Run(cn, files, 1, "notes.txt", New Date(2020, 1, 2), 12345, System.Text.Encoding.ASCII.GetBytes("stored file"))
             IO.File.WriteAllText(Path.Combine(Folder, "linked.txt"), "linked file")
-            Run(cn, files, 2, Path.Combine(Folder, "linked.txt"), New Date(2021, 1, 2), 11, Nothing)
             Run(cn, files, 3, Path.Combine(Folder, "gone.txt"), New Date(2019, 1, 2), 0, Nothing)
+            Run(cn, files, 2, Path.Combine(Folder, "linked.txt"), New Date(2021, 1, 2), 11, Nothing)
             Run(cn, item, 5, 1, "Old reverse", 1, "", "", "", "")
             Run(cn, "UPDATE CodeItems SET bDelete = 1 WHERE ID = @ID", 5)
             Run(cn, "INSERT INTO CodeDependencies (CodeID, DependencyID) VALUES (@CodeID, @DependencyID)", 2, 3)

@@ -7,6 +7,10 @@ Public Class SortTests
         Return list.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(index).Text).ToArray()
     End Function
 
+    Private Shared Function Rows(ByVal list As ListView) As String()
+        Return list.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(c) c.Text))).ToArray()
+    End Function
+
     <Fact>
     Public Sub AColumnClickSortsTheFilesTheHitsAndTheItems()
         Using s As New Session()
@@ -18,6 +22,11 @@ Public Class SortTests
             Assert.Equal({"", "11", FormatNumber(12345, 0)}, Column(files, 3))
             Session.Fire(files, "OnColumnClick", New ColumnClickEventArgs(3))
             Assert.Equal({FormatNumber(12345, 0), "11", ""}, Column(files, 3))
+            ' A list refilled while sorted ends in that order, with every column filled.
+            Dim sorted As String() = Rows(files)
+            s.Library.tvCodeItems.SelectedNode = s.Node("two.GDB", 3)
+            s.Library.tvCodeItems.SelectedNode = s.Node("two.GDB", 2)
+            Assert.Equal(sorted, Rows(files))
             s.Search("e")
             Session.Fire(s.SearchList, "OnColumnClick", New ColumnClickEventArgs(1))
             Assert.Equal(Column(s.SearchList, 1).OrderBy(Function(t) t), Column(s.SearchList, 1))
@@ -27,6 +36,10 @@ Public Class SortTests
             Dim added As Date() = Column(s.SearchList, 2).Select(Function(t) CDate(t)).ToArray()
             Assert.Equal(added.OrderBy(Function(d) d), added)
             Session.Fire(s.SearchList, "OnColumnClick", New ColumnClickEventArgs(2))
+            Assert.Equal(added.Reverse(), Column(s.SearchList, 2).Select(Function(t) CDate(t)))
+            s.Search("e")
+            Assert.Equal(8, s.SearchList.Items.Count)
+            Assert.DoesNotContain("", Column(s.SearchList, 1))
             Assert.Equal(added.Reverse(), Column(s.SearchList, 2).Select(Function(t) CDate(t)))
             Dim items As ListView = CType(gVariables.collTabPages("two.GDB"), ChildPage).lvRoot
             Session.Fire(items, "OnColumnClick", New ColumnClickEventArgs(1))
