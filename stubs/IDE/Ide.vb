@@ -209,6 +209,8 @@ Public Class ToolWindow
         End Get
         Set(ByVal value As String)
             Text = value
+            ' Mono draws a docked window's title bar itself and redraws it on a size change, not on new text.
+            OnSizeChanged(EventArgs.Empty)
         End Set
     End Property
 
