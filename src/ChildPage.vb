@@ -112,6 +112,11 @@ ByVal e As EventArgs) Handles lvRoot.Resize
             Me._mdbPath = Value
         End Set
     End Property
+    Private Sub lvRoot_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lvRoot.VisibleChanged
+        ' Mono leaves the column headers under the items of a list laid out while hidden; sorted
+        ' again once it shows, the list is laid out anew with its headers on top.
+        If lvRoot.Visible Then lvRoot.Sort()
+    End Sub
     Private Sub lvRoot_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvRoot.ColumnClick
         Me.Cursor = Cursors.WaitCursor
         lvRootItemSorter.SortColumn = e.Column

@@ -55,6 +55,9 @@ Partial Public Class CodeLibViewer
       If dlgResult = DialogResult.OK Then
         Dim alFiles As ArrayList = ExtractFiles(FolderBrowserDialog1.SelectedPath, lvFile, "CodeFiles")
       End If
+      ' The list takes the focus back from the dialogs, as on .NET; Mono without a window manager
+      ' gives it to no control.
+      lvFile.Focus()
     End If
   End Sub
 
@@ -112,6 +115,7 @@ Partial Public Class CodeLibViewer
             End Try
           Next i
         End If
+        lvFile.Focus()
       End If
     End If
   End Sub

@@ -28,7 +28,8 @@ Public Class FileTests
         Using s As New Session()
             Dim target As String = Directory.CreateDirectory(Path.Combine(s.Folder, "export")).FullName
             SaveSetting(gVariables.AppName, "Settings", "LastExtractPath", target)
-            ShowFiles(s, "notes.txt", "linked.txt")
+            Dim files As ListView = ShowFiles(s, "notes.txt", "linked.txt")
+            files.Focus()
             s.Answer(Session.Press(DialogResult.OK))
             s.Viewer.miExport.PerformClick()
             Assert.Equal("stored file", File.ReadAllText(Path.Combine(target, "notes.txt")))
@@ -41,6 +42,12 @@ Public Class FileTests
             s.Viewer.miExport.PerformClick()
             Assert.NotEqual("changed", File.ReadAllText(shown(0)))
             Assert.Equal("changed", File.ReadAllText(shown(1)))
+            ' The list has the focus back after the dialogs, so a double-click views a stored file.
+            Dim extracted As String = Path.Combine(Path.GetTempPath(), "ZipTemp", "notes.txt")
+            If File.Exists(extracted) Then File.Delete(extracted)
+            Named(files, "notes.txt").Focused = True
+            Session.Fire(files, "OnDoubleClick", EventArgs.Empty)
+            Assert.Equal("stored file", File.ReadAllText(extracted))
             Assert.Equal(4, s.Answered.Count)
             Assert.Empty(s.Unexpected)
         End Using
@@ -85,7 +92,6 @@ Public Class FileTests
             s.Answer(Session.Press(DialogResult.No))
             s.Viewer.miView.PerformClick()
             Assert.Equal(3, files.Items.Count)
-            files.Focus()
             s.Answer(Session.Press(DialogResult.Yes))
             s.Viewer.miView.PerformClick()
             Assert.Equal(2, files.Items.Count)
