@@ -46,8 +46,8 @@ Partial Public Class CodeLibFBVS
             gVariables.ViewerCaption, _
             "{A58243F2-33C2-4722-8587-D4AC4FD16236}", oObj)
             ' The window is visible while the user control is hosted and hidden afterwards, until
-            ' ShowCommon or a search shows it. A hosting failure is swallowed and leaves
-            ' _CodeLibViewer as Nothing.
+            ' ShowCommon or a search shows it. A failure once the control is hosted is swallowed;
+            ' a hosting failure goes on to the caller, which shows it.
             gVariables.ViewerWindow.Visible = True
             _AddInCtrl = oObj
             oObj = _AddInCtrl.HostUserControl(Assembly.GetExecutingAssembly().Location, "CodeLibFBVS.CodeLibViewer")
@@ -57,6 +57,7 @@ Partial Public Class CodeLibFBVS
             Call tvInitialize()
             gVariables.ViewerWindow.Visible = False
         Catch err As Exception
+            If Me._CodeLibViewer Is Nothing Then Throw
         End Try
         Try
             Dim _AddInCtrl As VSUserControlHostLib.IVSUserControlHostCtl
@@ -72,6 +73,7 @@ Partial Public Class CodeLibFBVS
             Me._CodeLibSearch = oObj
             gVariables.SearchWindow.Visible = False
         Catch err As Exception
+            If Me._CodeLibSearch Is Nothing Then Throw
         End Try
         ' The page collection must exist before LoadState looks pages up in it. LoadGlobalDBs
         ' clears the search list, so it needs the search control hosted above.

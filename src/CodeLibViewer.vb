@@ -286,26 +286,29 @@ Partial Public Class CodeLibViewer
     gVariables.FbComm = New FbCommand("SELECT ""File"" FROM " & tableName & " WHERE ID = @ID", _
                                        gVariables.curTabPage.FbConn)
     gVariables.FbComm.Parameters.Add(New FbParameter("@ID", id))
-    gVariables.FbReader = gVariables.FbComm.ExecuteReader(CommandBehavior.SingleResult)
+    Try
+      gVariables.FbReader = gVariables.FbComm.ExecuteReader(CommandBehavior.SingleResult)
 
-    With gVariables.FbReader
-      ' When no row has this ID, no file is written.
-      If .Read Then
-        fileData = CType(gVariables.FbReader("File"), Byte())
-        ' FileMode.Create overwrites an existing file, which matches the replace prompt in
-        ' ExtractFiles.
-        fs = New FileStream(fileName, FileMode.Create, FileAccess.Write)
-        fs.Write(fileData, 0, fileData.Length)
-        fs.Close()
+      With gVariables.FbReader
+        ' When no row has this ID, no file is written.
+        If .Read Then
+          fileData = CType(gVariables.FbReader("File"), Byte())
+          ' FileMode.Create overwrites an existing file, which matches the replace prompt in
+          ' ExtractFiles.
+          fs = New FileStream(fileName, FileMode.Create, FileAccess.Write)
+          fs.Write(fileData, 0, fileData.Length)
+          fs.Close()
+        End If
+      End With
+    Finally
+      ' The reader and the command are closed even when the read fails.
+      If Not gVariables.FbReader Is Nothing Then
+        gVariables.FbReader.Close()
       End If
-    End With
-
-    If Not gVariables.FbReader Is Nothing Then
-      gVariables.FbReader.Close()
-    End If
-    If Not gVariables.FbComm Is Nothing Then
-      gVariables.FbComm.Dispose()
-    End If
+      If Not gVariables.FbComm Is Nothing Then
+        gVariables.FbComm.Dispose()
+      End If
+    End Try
     System.GC.Collect()
   End Sub
 #End Region

@@ -95,7 +95,9 @@ Public Class Connect
                 ' The resource is looked up next to Connect's type. If it is missing, the
                 ' exception lands in the empty Catch after the command is registered but before
                 ' any button exists.
-                gra.DrawImage(New Bitmap(Me.GetType, "CodeLib.bmp"), 0, 0)
+                Using icon As New Bitmap(Me.GetType, "CodeLib.bmp")
+                    gra.DrawImage(icon, 0, 0)
+                End Using
                 gra.Dispose()
 
 
@@ -246,11 +248,11 @@ Public Class Connect
                             Catch ex As Exception
                                 ' On failure the host DLL is registered silently with regsvr32 and
                                 ' creation is tried once more. A second failure falls to the outer
-                                ' Catch. The DLL name is relative, so it resolves against the
-                                ' process's working directory and search path.
+                                ' Catch. The tool comes from the system folder and the DLL from the
+                                ' add-in's own folder, never from the working directory.
                                 Dim proc As System.Diagnostics.Process = New System.Diagnostics.Process()
-                                proc.StartInfo.FileName = "regsvr32"
-                                proc.StartInfo.Arguments = "/s VSUserControlHost.dll"
+                                proc.StartInfo.FileName = System.IO.Path.Combine(Environment.SystemDirectory, "regsvr32.exe")
+                                proc.StartInfo.Arguments = "/s """ & System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location), "VSUserControlHost.dll") & """"
                                 proc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                                 proc.Start()
                                 proc.WaitForExit()

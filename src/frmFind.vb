@@ -198,6 +198,12 @@ Public Class frmFind
         reg = New System.Text.RegularExpressions.Regex("[A-Za-z0-9]", System.Text.RegularExpressions.RegexOptions.Compiled)
 
         If sSearchString Is Nothing Then Exit Sub
+        ' Replace starts at the selection start, so that a highlighted match is the one replaced.
+        If sMode = "Replace" AndAlso r.ActiveTextAreaControl.SelectionManager.HasSomethingSelected Then
+            r.ActiveTextAreaControl.Caret.Position = r.Document.OffsetToPosition(r.ActiveTextAreaControl.SelectionManager.SelectionCollection(0).Offset)
+        End If
+        ' Set once the search has wrapped to the start of the text.
+        Dim bWrapped As Boolean = False
 
         ' This loop only leaves through Exit Sub. Each pass moves the caret to the end of the
         ' match it rejected, so the next search starts past it. That relies on a non-empty search
@@ -246,6 +252,11 @@ Public Class frmFind
                     End If
                 End If
 
+                ' A first match that is not a whole word: search on from its end, once round.
+                If iSearchLocation = -1 AndAlso bMatchWholeWord AndAlso Not bWrapped Then
+                    bWrapped = True
+                    Continue Do
+                End If
                 If iSearchLocation = -1 Then
                     Dim sErrorStmt As String
                     sErrorStmt = "The specified text was not found."
@@ -259,9 +270,10 @@ Public Class frmFind
                     If sMode = "Replace" Then
                         r.ActiveTextAreaControl.SelectionManager.RemoveSelectedText()
                         ' Removing the selection leaves iSTART at the gap, so the replacement goes
-                        ' in where the match began.
+                        ' in where the match began. The caret moves past it, so the next search
+                        ' does not find the replacement.
                         r.Document.Insert(iSTART, txtReplace.Text)
-                        r.ActiveTextAreaControl.Document.OffsetToPosition(iSTART + txtReplace.Text.Length)
+                        r.ActiveTextAreaControl.Caret.Position = r.ActiveTextAreaControl.Document.OffsetToPosition(iSTART + txtReplace.Text.Length)
                     End If
                 End If
                 Exit Sub
@@ -296,7 +308,7 @@ Public Class frmFind
                         r.BeginUpdate()
                         r.ActiveTextAreaControl.SelectionManager.RemoveSelectedText()
                         r.Document.Insert(iSTART, txtReplace.Text)
-                        r.ActiveTextAreaControl.Document.OffsetToPosition(iSTART + txtReplace.Text.Length)
+                        r.ActiveTextAreaControl.Caret.Position = r.ActiveTextAreaControl.Document.OffsetToPosition(iSTART + txtReplace.Text.Length)
                         r.EndUpdate()
                     End If
                     Exit Sub
@@ -353,10 +365,11 @@ Public Class frmFind
 
     End Sub
     Private Sub ReplaceRichTextBox(ByRef r As ICSharpCode.TextEditor.TextEditorControl, ByVal sSearchKey As String, ByVal sReplaceKey As String, ByVal bMatchCase As Boolean, ByVal bMatchWholeWord As Boolean)
-        ' Every occurrence is replaced case-sensitively in one step; bMatchCase and
-        ' bMatchWholeWord do not affect this overload. String.Replace throws on an empty key,
-        ' which the callers rule out.
-        r.Text = r.Text.Replace(sSearchKey, sReplaceKey)
+        ' Every occurrence is replaced in one step, with the same case and whole-word rules as
+        ' Find. The callers rule out an empty key.
+        Dim sPattern As String = System.Text.RegularExpressions.Regex.Escape(sSearchKey)
+        If bMatchWholeWord Then sPattern = "(?<![A-Za-z0-9])" & sPattern & "(?![A-Za-z0-9])"
+        r.Text = System.Text.RegularExpressions.Regex.Replace(r.Text, sPattern, sReplaceKey.Replace("$", "$$"), If(bMatchCase, System.Text.RegularExpressions.RegexOptions.None, System.Text.RegularExpressions.RegexOptions.IgnoreCase))
     End Sub
 #End Region
 

@@ -106,6 +106,12 @@ Public Class EditorTests
             find.btnFind.PerformClick()
             Assert.Equal("S", area.SelectionManager.SelectedText)
             Assert.Equal(18, area.TextArea.SelectionStart)
+            ' Wrapping round, a whole word is found past a first match inside a longer word.
+            s.Viewer.tacCode.Text = "subtotal = total + 1"
+            area.Caret.Position = New TextLocation With {.Column = 20}
+            find = OpenFind(area.TextArea, "total", wholeWord:=True)
+            find.btnFind.PerformClick()
+            Assert.Equal(11, area.TextArea.SelectionStart)
             ' The notes: a whole word, and the case, must match too.
             find = OpenFind(s.Viewer.rtbNotes, "Rev", wholeWord:=True)
             s.Answer(Session.Press(DialogResult.OK), Session.Press(DialogResult.OK))

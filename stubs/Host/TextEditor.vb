@@ -115,6 +115,20 @@ Namespace ICSharpCode.TextEditor
             End Get
         End Property
 
+        Public ReadOnly Property HasSomethingSelected() As Boolean
+            Get
+                Return area.SelectionLength > 0
+            End Get
+        End Property
+
+        ' The box holds one selection.
+        Public ReadOnly Property SelectionCollection() As List(Of DefaultSelection)
+            Get
+                Dim document As New DefaultDocument(area)
+                Return New List(Of DefaultSelection) From {New DefaultSelection(document, document.OffsetToPosition(area.SelectionStart), document.OffsetToPosition(area.SelectionStart + area.SelectionLength))}
+            End Get
+        End Property
+
         Public Sub ClearSelection()
             area.Select(area.SelectionStart + area.SelectionLength, 0)
         End Sub
