@@ -73,7 +73,7 @@ ByVal e As EventArgs) Handles lvRoot.Resize
     ''' <summary>
     ''' dbPath must be set before this is called, since it forms part of the connection string.
     ''' </summary>
-    Public Sub PortConnection()
+    Public Sub OpenConnection()
         _FbConn = New FirebirdSql.Data.FirebirdClient.FbConnection(gVariables.strProvider & dbPath & gVariables.htPassword.Item(gVariables.strMDB).ToString)
         _FbConn.Open()
     End Sub

@@ -642,7 +642,7 @@ Partial Public Class CodeLibFBVS
         gVariables.htPassword(pageName) = ";Password=masterkey"
         gVariables.strMDB = pageName
         Try
-            cp.PortConnection()
+            cp.OpenConnection()
         Catch ex As Exception
             gVariables.htPassword.Remove(pageName)
             gVariables.strMDB = If(gVariables.curTabPage Is Nothing, "", gVariables.curTabPage.Text)

@@ -18,8 +18,8 @@ Public Class frmPassword
     End Enum
     Private _Mode As Mode = Mode.SetupPass
 
-    Private Sub btnApply_Click2(ByVal sender As System.Object, _
-                                ByVal e As System.EventArgs) Handles btnOK.Click
+    Private Sub btnOK_Click(ByVal sender As System.Object, _
+                            ByVal e As System.EventArgs) Handles btnOK.Click
         Select Case _Mode
             Case Mode.SetupPass
                 ' Both entries are trimmed, so surrounding spaces are ignored; two empty entries
@@ -44,8 +44,8 @@ Public Class frmPassword
         End Select
     End Sub
 
-    Private Sub frmPass_Load2(ByVal sender As System.Object, _
-                              ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPassword_Load(ByVal sender As System.Object, _
+                                 ByVal e As System.EventArgs) Handles MyBase.Load
         Select Case _Mode
             Case Mode.SetupPass
                 lblPass.Text = "New password:"
@@ -61,10 +61,8 @@ Public Class frmPassword
                 ' With the designer sizes, 8 + 26 + 10 puts the label at 44 and the box at 41.
                 lblPass.Top = lblMsg.Top + lblMsg.Height + 10
                 tbNew.Top = lblPass.Top - 3
-                Dim x As Integer = lblPass.Left
-                Dim w As Integer = lblPass.Width
                 ' With the designer sizes, 18 + 78 + 3 = 99.
-                tbNew.Left = x + w + 3
+                tbNew.Left = lblPass.Left + lblPass.Width + 3
                 tbNew.Width = tbNew.Width + 30
         End Select
     End Sub
@@ -93,7 +91,7 @@ Public Class frmPassword
     Private Sub tbNew_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tbNew.KeyDown
         Select Case e.KeyCode
             Case Keys.Return
-                btnApply_Click2(Me, Nothing)
+                btnOK_Click(Me, Nothing)
         End Select
     End Sub
 
