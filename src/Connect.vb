@@ -37,9 +37,6 @@ Public Class Connect
                 ByRef custom As System.Array) Implements Extensibility.IDTExtensibility2.OnConnection
         gVariables.applicationObject = CType(application, _DTE)
 
-        '////////////////////////////////////////////////////////////
-        '/// START NEW PART
-        '////////////////////////////////////////////////////////////
         gVariables.addInInstance = CType(addInInst, AddIn)
         ' Only startup and after-startup connections go on to build the button. Every other
         ' connect mode returns here with just applicationObject and addInInstance set.
@@ -54,9 +51,6 @@ Public Class Connect
             End Select
         End If
 
-        '////////////////////////////////////////////////////////////
-        '/// END NEW PART
-        '////////////////////////////////////////////////////////////
         Dim objarr(-1) As Object
 
         Dim objCmds As Commands = gVariables.applicationObject.Commands()
@@ -131,9 +125,9 @@ Public Class Connect
         Select Case disconnectMode
 
             Case Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, Extensibility.ext_DisconnectMode.ext_dm_UserClosed
-                If Not ViewerWindow Is Nothing Then ViewerWindow.Close(1)
-                If Not SearchWindow Is Nothing Then SearchWindow.Close(1)
-                If Not ContentsWindow Is Nothing Then ContentsWindow.Close(1)
+                If Not ViewerWindow Is Nothing Then ViewerWindow.Close(vsSaveChanges.vsSaveChangesYes)
+                If Not SearchWindow Is Nothing Then SearchWindow.Close(vsSaveChanges.vsSaveChangesYes)
+                If Not ContentsWindow Is Nothing Then ContentsWindow.Close(vsSaveChanges.vsSaveChangesYes)
 
                 Try
                     Dim objCmds As Commands = gVariables.applicationObject.Commands
@@ -185,12 +179,9 @@ Public Class Connect
     '/// Put code to clean up in here.
     '/// <param name="custom"></param>
     Public Sub OnBeginShutdown(ByRef custom As System.Array) Implements Extensibility.IDTExtensibility2.OnBeginShutdown
-        If Not ViewerWindow Is Nothing Then ViewerWindow.Close(1)
-        If Not SearchWindow Is Nothing Then SearchWindow.Close(1)
-        If Not ContentsWindow Is Nothing Then
-            ContentsWindow.Close(1)
-        Else
-        End If
+        If Not ViewerWindow Is Nothing Then ViewerWindow.Close(vsSaveChanges.vsSaveChangesYes)
+        If Not SearchWindow Is Nothing Then SearchWindow.Close(vsSaveChanges.vsSaveChangesYes)
+        If Not ContentsWindow Is Nothing Then ContentsWindow.Close(vsSaveChanges.vsSaveChangesYes)
         ViewerWindow = Nothing
         SearchWindow = Nothing
         ContentsWindow = Nothing
