@@ -86,17 +86,14 @@ Partial Public Class CodeLibFBVS
 
 #Region " -- Shared Subroutines --- "
     Public Shared Function GetImage(ByVal imageName As String) As Bitmap
-        Dim bmpImage As Bitmap
-        bmpImage = rmToolBarItems.GetObject(imageName)
-        GetImage = bmpImage
+        Return rmToolBarItems.GetObject(imageName)
     End Function
     Friend Shared Sub EditorSettings(ByVal caller As TextEditorControl)
         Dim ntp As ITextEditorProperties = caller.TextEditorProperties
 
-        Dim bCaretEOL As String = GetSetting(gVariables.AppName, "Settings", "AllowCaretBeyondEOL", "True")
         ' Defaults apply only when a setting is missing. CType from String to Boolean throws
         ' unless the stored text parses as a Boolean.
-        ntp.AllowCaretBeyondEOL = CType(bCaretEOL, Boolean)
+        ntp.AllowCaretBeyondEOL = CType(GetSetting(gVariables.AppName, "Settings", "AllowCaretBeyondEOL", "True"), Boolean)
         ntp.AutoInsertCurlyBracket = CType(GetSetting(gVariables.AppName, "Settings", "AutoInsertCurlyBracket", "True"), Boolean)
         ntp.ConvertTabsToSpaces = CType(GetSetting(gVariables.AppName, "Settings", "ConvertTabsToSpaces", "False"), Boolean)
         ntp.EnableFolding = CType(GetSetting(gVariables.AppName, "Settings", "Folding", "True"), Boolean)
@@ -108,8 +105,7 @@ Partial Public Class CodeLibFBVS
         ntp.ShowHorizontalRuler = CType(GetSetting(gVariables.AppName, "Settings", "HorizontalRuler", "False"), Boolean)
         ntp.ShowInvalidLines = CType(GetSetting(gVariables.AppName, "Settings", "InvalidLine", "False"), Boolean)
 
-        Dim showLineNumbers As Boolean = CType(GetSetting(gVariables.AppName, "Settings", "LineNumber", "True"), Boolean)
-        ntp.ShowLineNumbers = showLineNumbers
+        ntp.ShowLineNumbers = CType(GetSetting(gVariables.AppName, "Settings", "LineNumber", "True"), Boolean)
         ntp.ShowMatchingBracket = CType(GetSetting(gVariables.AppName, "Settings", "ShowMatchingBracket", "True"), Boolean)
         ntp.ShowSpaces = CType(GetSetting(gVariables.AppName, "Settings", "Space", "False"), Boolean)
         ntp.ShowTabs = CType(GetSetting(gVariables.AppName, "Settings", "Tab", "False"), Boolean)
@@ -119,7 +115,6 @@ Partial Public Class CodeLibFBVS
         ntp.UseAntiAliasedFont = CType(GetSetting(gVariables.AppName, "Settings", "AntiAlias", "False"), Boolean)
 
         ntp.VerticalRulerRow = CType(GetSetting(gVariables.AppName, "Settings", "ColumnRulerRow", "80"), Integer)
-        ntp = Nothing
 
         caller.ActiveTextAreaControl.TextArea.AllowDrop = CType(GetSetting(gVariables.AppName, "Settings", "AllowDrop", "True"), Boolean)
         ' Called after every property is set so the editor picks up all of them together.
@@ -175,8 +170,8 @@ Partial Public Class CodeLibFBVS
 
         If CType(GetSetting(gVariables.AppName, "Settings", "SaveState", "False"), Boolean) = True Then
             Dim StateID, StateDB As String
-            StateID = GetSetting(gVariables.AppName, "Settings", "StateFBID", "0").ToString
-            StateDB = GetSetting(gVariables.AppName, "Settings", "StateFBDB", "").ToString
+            StateID = GetSetting(gVariables.AppName, "Settings", "StateFBID", "0")
+            StateDB = GetSetting(gVariables.AppName, "Settings", "StateFBDB", "")
             ' OrElse means the saved selection is tried unless both values are still at their
             ' defaults. StateFBDB holds the page name and StateFBID the node Tag, written when the
             ' control is disposed.
@@ -567,7 +562,7 @@ Partial Public Class CodeLibFBVS
                     ' unknown key throws and is reported.
                     tvCodeItems.SelectedNode = CType(gVariables.curTabPage.collNodes(CStr(.Tag)), TreeNode)
                 Catch ex As Exception
-                    MessageBox.Show(ex.Message.ToString(), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End With
         End If
@@ -806,7 +801,7 @@ Partial Public Class CodeLibFBVS
                     ' Columns end up as Description, then database page name, then DateAdded. The
                     ' record ID becomes the item Tag and bChild picks the leaf icon. The
                     ' double-click handler relies on the page name being in the second column.
-                    Call AddListView(Me._CodeLibSearch.lvSearch, (gVariables.FbReader("Description")).ToString(), CStr(dd.Key), gVariables.FbReader("DateAdded").ToString(), CType(gVariables.FbReader("ID"), Integer), CType(gVariables.FbReader("bChild"), Boolean))
+                    Call AddListView(Me._CodeLibSearch.lvSearch, gVariables.FbReader("Description").ToString(), CStr(dd.Key), gVariables.FbReader("DateAdded").ToString(), CType(gVariables.FbReader("ID"), Integer), CType(gVariables.FbReader("bChild"), Boolean))
                     i += 1
                 Loop
             Catch ex As Exception
@@ -847,12 +842,10 @@ Partial Public Class CodeLibFBVS
         ' chunk cannot split a character, since each byte is one character; bytes above 127 come
         ' out as '?'.
         Dim outBuf(100000) As Byte, bytesRead As Integer
-        Dim totalBytesRead As Integer = 0
 
         Do
             bytesRead = inputZipStream.Read(outBuf, 0, outBuf.Length)
             If bytesRead > 0 Then
-                totalBytesRead += bytesRead
                 outputStr.Append(System.Text.Encoding.ASCII.GetString(outBuf, 0, bytesRead))
             Else
                 Exit Do

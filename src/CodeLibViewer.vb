@@ -53,7 +53,7 @@ Partial Public Class CodeLibViewer
       FolderBrowserDialog1.SelectedPath = GetSetting(gVariables.AppName, "Settings", "LastExtractPath", Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments))
       dlgResult = FolderBrowserDialog1.ShowDialog
       If dlgResult = DialogResult.OK Then
-        Dim alFiles As ArrayList = ExtractFiles(FolderBrowserDialog1.SelectedPath, lvFile, "CodeFiles")
+        ExtractFiles(FolderBrowserDialog1.SelectedPath, lvFile, "CodeFiles")
       End If
       ' The list takes the focus back from the dialogs, as on .NET; Mono without a window manager
       ' gives it to no control.
@@ -152,7 +152,7 @@ Partial Public Class CodeLibViewer
   ' *                                                   *
   ' *****************************************************/
   Public Shared Function CreateTempDir(Optional ByVal dirName As String = "ZipTemp") As String
-    Dim result, tempDir As String
+    Dim tempDir As String
 
     Dim tempPath As String = Path.GetTempPath()
     ' GetTempPath ends in a separator, so the default call yields "<temp>\ZipTemp".
@@ -173,8 +173,7 @@ Partial Public Class CodeLibViewer
         Directory.SetCurrentDirectory(tempDir)
       End If
     End Try
-    result = tempDir
-    Return result
+    Return tempDir
   End Function
 
   ' ******************************************************
@@ -196,7 +195,6 @@ Partial Public Class CodeLibViewer
     Dim targetFile As String = Nothing
     Dim fiFile As FileInfo
     Dim upper As Integer
-    Dim result As ArrayList
     Dim dlgResult As DialogResult
     Dim alFiles As ArrayList = New ArrayList
 
@@ -249,7 +247,7 @@ Partial Public Class CodeLibViewer
             ' goes on.
             File.Copy(lv.SelectedItems(i).Text, targetFile, True)
           Catch ex As System.Exception
-            MessageBox.Show(ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
           End Try
         Else
           ExtractFromDb(extractPath & Path.DirectorySeparatorChar & lv.SelectedItems(i).Text, CInt(lv.SelectedItems(i).Tag), tableName)
@@ -262,8 +260,7 @@ Partial Public Class CodeLibViewer
     Next
     GC.Collect()
 
-    result = alFiles
-    Return result
+    Return alFiles
   End Function
 
   ' *****************************************************
@@ -388,7 +385,6 @@ Partial Public Class CodeLibViewer
   ' *                                                   *
   ' *****************************************************/
   Public Function GetTextDocument(ByVal projItem As EnvDTE.ProjectItem, ByVal visible As Boolean) As EnvDTE.TextDocument
-    Dim result As EnvDTE.TextDocument
     Dim txtDoc As EnvDTE.TextDocument = Nothing
 
     Try
@@ -400,8 +396,7 @@ Partial Public Class CodeLibViewer
       txtDoc = projItem.Document.Object("TextDocument")
     End Try
 
-    result = txtDoc
-    Return result
+    Return txtDoc
   End Function
 
   ' *****************************************************

@@ -143,14 +143,12 @@ Public Class frmFind
         ' Holds the search options.
         Dim searchOptions As System.Windows.Forms.RichTextBoxFinds = System.Windows.Forms.RichTextBoxFinds.None
 
-        Dim bFlip As Boolean = True
-
         ' Depending on use case, change search options.
-        If bFlip = (bMatchCase And bMatchWholeWord) Then
+        If bMatchCase And bMatchWholeWord Then
             searchOptions = System.Windows.Forms.RichTextBoxFinds.MatchCase Or System.Windows.Forms.RichTextBoxFinds.WholeWord
-        ElseIf bFlip = bMatchCase Then
+        ElseIf bMatchCase Then
             searchOptions = System.Windows.Forms.RichTextBoxFinds.MatchCase
-        ElseIf bFlip = bMatchWholeWord Then
+        ElseIf bMatchWholeWord Then
             searchOptions = System.Windows.Forms.RichTextBoxFinds.WholeWord
         Else
             searchOptions = RichTextBoxFinds.None
@@ -229,7 +227,6 @@ Public Class frmFind
                 ' message is shown.
                 Dim iSTART As Integer = Math.Min(r.Document.TextLength, Math.Max(0, iSearchLocation))
                 Dim iEND As Integer = Math.Min(r.Document.TextLength, iSTART + sSearchString.Length)
-                r.ActiveTextAreaControl.Document.OffsetToPosition(iEND)
                 ' The caret is placed at iEND. The after-match check reads the character at the
                 ' caret, and the next pass searches onward from here.
                 r.ActiveTextAreaControl.Caret.Position = r.Document.OffsetToPosition(iEND)
@@ -258,11 +255,7 @@ Public Class frmFind
                     Continue Do
                 End If
                 If iSearchLocation = -1 Then
-                    Dim sErrorStmt As String
-                    sErrorStmt = "The specified text was not found."
-                    Dim result As DialogResult
-                    ' Displays the MessageBox.
-                    result = MessageBox.Show(sErrorStmt, "Find", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show("The specified text was not found.", "Find", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Else
                     r.ActiveTextAreaControl.TextArea.SelectionManager.ClearSelection()
                     r.ActiveTextAreaControl.TextArea.SelectionManager.SetSelection(New ICSharpCode.TextEditor.Document.DefaultSelection(r.Document, r.Document.OffsetToPosition(iSTART), r.Document.OffsetToPosition(iEND)))
@@ -280,7 +273,6 @@ Public Class frmFind
             Else
                 Dim iSTART As Integer = Math.Min(r.Document.TextLength, Math.Max(0, iSearchLocation))
                 Dim iEND As Integer = Math.Min(r.Document.TextLength, iSTART + sSearchString.Length)
-                r.ActiveTextAreaControl.Document.OffsetToPosition(iEND)
                 r.ActiveTextAreaControl.Caret.Position = r.Document.OffsetToPosition(iEND)
                 If bMatchWholeWord Then
                     ' The character before the match must not be alphanumeric.
@@ -324,19 +316,16 @@ Public Class frmFind
         If sSearchKey Is Nothing Then Exit Sub
 
         Dim searchOptions As System.Windows.Forms.RichTextBoxFinds
-        Dim bFlip As Boolean
-
-        bFlip = True
 
         i = 0
         j = 0
 
         ' Depending on how the decision structure is laid out, change search options.
-        If bFlip = (bMatchCase And bMatchWholeWord) Then
+        If bMatchCase And bMatchWholeWord Then
             searchOptions = System.Windows.Forms.RichTextBoxFinds.MatchCase Or System.Windows.Forms.RichTextBoxFinds.WholeWord
-        ElseIf bFlip = bMatchCase Then
+        ElseIf bMatchCase Then
             searchOptions = System.Windows.Forms.RichTextBoxFinds.MatchCase
-        ElseIf bFlip = bMatchWholeWord Then
+        ElseIf bMatchWholeWord Then
             searchOptions = System.Windows.Forms.RichTextBoxFinds.WholeWord
         Else
             searchOptions = System.Windows.Forms.RichTextBoxFinds.None
