@@ -42,6 +42,17 @@ Partial Public Class CodeLibViewer
     RaiseEvent lvDoubleClick(sender, e)
   End Sub
 
+  Private Sub lv_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lvFile.VisibleChanged, lvDependencies.VisibleChanged, lvChildParent.VisibleChanged
+    ' Mono leaves the column headers under the items of a list filled while hidden; an update
+    ' ended once it shows lays the list out anew, headers on top.
+    With CType(sender, ListView)
+      If .Visible Then
+        .BeginUpdate()
+        .EndUpdate()
+      End If
+    End With
+  End Sub
+
 #Region " File View "
   ' *****************************************************
   ' * Export a file to a named location.            *
